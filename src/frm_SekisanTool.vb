@@ -85,7 +85,7 @@ Public Class frm_SekisanTool
             End If
             ' The title version is read from the executable under this fixed name in the
             ' application folder.
-            ExePath = G_strDataDBDir & "\建築積算データチェックツール.exe"
+            ExePath = G_strDataDBDir & IO.Path.DirectorySeparatorChar & "建築積算データチェックツール.exe"
             Dim objFvInfo As System.Diagnostics.FileVersionInfo = System.Diagnostics.FileVersionInfo.GetVersionInfo(ExePath)
             Me.Text = "建築積算データチェックツール" & "  Ver" & objFvInfo.FileVersion
             txtFile.ReadOnly = True

@@ -23,7 +23,7 @@ Partial Public Class frm_SummarySheet
             Dim strModuleNm As String '取得する実行ファイル
             ' The version comes from the executable in the data folder, not the running assembly.
             ' If that file is missing, the error skips the rest of the load.
-            strModuleNm = frm_SekisanTool.G_strDataDBDir & "\" & "建築積算データチェックツール.exe"
+            strModuleNm = frm_SekisanTool.G_strDataDBDir & IO.Path.DirectorySeparatorChar & "建築積算データチェックツール.exe"
             Dim myFVI As FileVersionInfo = FileVersionInfo.GetVersionInfo(strModuleNm)
             Me.Text = "集計表" & "  " & "Ver" & myFVI.FileVersion
 
