@@ -238,7 +238,7 @@ Public Class CFile
                 End If
 
                 'パス名とファイル名を分離
-                wint_Dot = InStrRev(wstr_FullPath, "\")
+                wint_Dot = InStrRev(wstr_FullPath, IO.Path.DirectorySeparatorChar)
                 If wint_Dot < 1 Then
                     If ibol_MsgShow Then
                         MessageBox.Show("パス名が存在しません", _
@@ -253,7 +253,7 @@ Public Class CFile
 
             'パス名とファイル名を分離
             wstr_PathName = CText.gco_Left(wstr_FullPath, wint_Dot)
-            ' The folder keeps its trailing backslash. "C:\out\a.csv" gives "C:\out\" and "a.csv".
+            ' The folder keeps its trailing separator. "C:\out\a.csv" gives "C:\out\" and "a.csv".
             wstr_FileName = CText.gco_Mid(wstr_FullPath, wint_Dot + 1, wstr_FullPath.Length)
 
             '取得されたフルパス名を設定
@@ -421,8 +421,8 @@ Public Class CFile
                 End If
 
                 'パス名とファイル名を分離
-                wint_Dot = InStrRev(wstr_FullPath, "\")
-                ' wint_Dot now holds the last backslash position, which the split after the loop
+                wint_Dot = InStrRev(wstr_FullPath, IO.Path.DirectorySeparatorChar)
+                ' wint_Dot now holds the last separator position, which the split after the loop
                 ' uses.
                 If wint_Dot < 1 Then
                     If ibol_MsgShow Then

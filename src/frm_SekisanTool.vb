@@ -1281,11 +1281,11 @@ Public Class frm_SekisanTool
                     mobj_Sekisantool.Refresh()
                 End While
                 txt_InputFileName.Text = strFileName
-                ShebetsuDataPathArr = strFileName.Split("\")
+                ShebetsuDataPathArr = strFileName.Split(IO.Path.DirectorySeparatorChar)
                 Dim intPathLen As Integer = 0
                 intPathLen = ShebetsuDataPathArr.Count
                 ' For example, "C:\data\工事A.csv" gives KoujiName "工事A" and CarentFolName
-                ' "C:\data\", with the trailing backslash. Replace is case-sensitive, so a ".CSV"
+                ' "C:\data\", with the trailing separator. Replace is case-sensitive, so a ".CSV"
                 ' extension stays in KoujiName.
                 KoujiName = ShebetsuDataPathArr(intPathLen - 1).Replace(".csv", "")
                 CarentFolName = strFileName.Replace(ShebetsuDataPathArr(intPathLen - 1), "")

@@ -761,10 +761,11 @@ Namespace Global.FarPoint.Win.Spread
             End Set
         End Property
 
+        ''' <summary>The sheet shown: the first one while no sheet index (-1) is set.</summary>
         Public ReadOnly Property ActiveSheet As SheetView
             Get
-                If mActiveSheetIndex < 0 OrElse mActiveSheetIndex >= Sheets.Count Then Return Nothing
-                Return Sheets(mActiveSheetIndex)
+                If Sheets.Count = 0 Then Return Nothing
+                Return Sheets(Math.Max(0, Math.Min(mActiveSheetIndex, Sheets.Count - 1)))
             End Get
         End Property
 
