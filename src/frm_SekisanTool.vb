@@ -1557,9 +1557,9 @@ Public Class frm_SekisanTool
                 .Pos(0, 3, 2, rowCnt + 2).Attr.Box(CType(0, ExcelCreator.xlBoxType), CType(33554432, ExcelCreator.xlLineStyle))
                 .CloseBook(True)
             End With
-            ' Offers to open the file only when Excel is registered. Process.Start opens it with
-            ' whatever program is associated with .xls.
-            If Type.GetTypeFromProgID("Excel.Application") Is Nothing Then
+            ' Offers to open the file only when Excel is registered (COM, so only on Windows).
+            ' Process.Start opens it with whatever program is associated with .xls.
+            If Environment.OSVersion.Platform <> PlatformID.Win32NT OrElse Type.GetTypeFromProgID("Excel.Application") Is Nothing Then
                 MessageBox.Show("エラーリスト.xls を作成しました。", "完了メッセージ")
             Else
                 Dim DialogRtn As System.Windows.Forms.DialogResult

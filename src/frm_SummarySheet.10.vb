@@ -145,8 +145,8 @@ Partial Public Class frm_SummarySheet
 
             'Excelがインストールされていない場合
 
-            If System.Type.GetTypeFromProgID("Excel.Application") Is Nothing Then
-                ' Reached when GetTypeFromProgID finds no registered Excel class. The file is then
+            If Environment.OSVersion.Platform <> PlatformID.Win32NT OrElse System.Type.GetTypeFromProgID("Excel.Application") Is Nothing Then
+                ' Reached off Windows or when GetTypeFromProgID finds no registered Excel class. The file is then
                 ' only reported, and opening it is not offered.
                 MessageBox.Show("集計表.xls を作成しました。", "完了メッセージ")
                 Exit Sub
