@@ -273,7 +273,7 @@ Partial Public Class frm_SummarySheet
                         End If
                         If .Cells(i, 8).Value = "タイプ" Then
                             resultType = Int(resultType * iHanni + 0.5) / iHanni
-                            .Cells(i, x + 9).Value = CDbl(CText.gco_NULL(resultType)).ToString("F")
+                            .Cells(i, x + 9).Value = CDbl(CText.gco_CDecZero(resultType)).ToString("F")
                             .Cells(i, x + 9).HorizontalAlignment = FarPoint.Win.Spread.CellHorizontalAlignment.Right
                             resultType = 0
                         End If
@@ -295,13 +295,13 @@ Partial Public Class frm_SummarySheet
                         End If
                         If .Cells(i, 8).Value = "ゾーン" Then
                             aux = Int(aux * iHanni + 0.5) / iHanni
-                            .Cells(i, x + 9).Value = CDbl(CText.gco_NULL(aux)).ToString("F")
+                            .Cells(i, x + 9).Value = CDbl(CText.gco_CDecZero(aux)).ToString("F")
                             .Cells(i, x + 9).HorizontalAlignment = FarPoint.Win.Spread.CellHorizontalAlignment.Right
                             aux = 0
                         End If
                         If .Cells(i, 8).Value = "工区" Then
                             result = Int(result * iHanni + 0.5) / iHanni
-                            .Cells(i, x + 9).Value = CDbl(CText.gco_NULL(result)).ToString("F")
+                            .Cells(i, x + 9).Value = CDbl(CText.gco_CDecZero(result)).ToString("F")
                             .Cells(i, x + 9).HorizontalAlignment = FarPoint.Win.Spread.CellHorizontalAlignment.Right
                             result = 0
                         End If
