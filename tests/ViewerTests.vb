@@ -107,6 +107,14 @@ Public Class ViewerTests
             Assert.NotEmpty(rooms)
             Assert.All(rooms, Sub(r) Assert.StartsWith("B工区/", r))
             Assert.NotEqual(allTotal, viewer.spd_Middle_Sheet1.Cells(1, 0).Text)
+            ' Deeper nodes match their ancestors too: A工区 / Z1 / 別棟 keeps 室2 only.
+            ClickNode(viewer, root.Nodes(0))
+            root.Nodes(0).Expand()
+            ClickNode(viewer, root.Nodes(0).Nodes(0))
+            root.Nodes(0).Nodes(0).Expand()
+            Dim tou = root.Nodes(0).Nodes(0).Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "別棟")
+            ClickNode(viewer, tou)
+            Assert.Equal({"A工区/室2"}, VisibleRows(viewer).Where(Function(r) Not r.StartsWith("/")))
             ClickNode(viewer, root)
             Assert.Equal(allTotal, viewer.spd_Middle_Sheet1.Cells(1, 0).Text)
         Finally
