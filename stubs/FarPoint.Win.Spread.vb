@@ -301,21 +301,17 @@ Namespace Global.FarPoint.Win.Spread
         End Property
     End Class
 
-    Public Class RowCollection
-        Private ReadOnly mSheet As SheetView
-        Friend ReadOnly List As New List(Of Row)
+    ''' <summary>Rows or columns by index.</summary>
+    Public MustInherit Class ItemCollection(Of T)
+        Friend ReadOnly List As New List(Of T)
 
-        Friend Sub New(ByVal sheet As SheetView)
-            mSheet = sheet
-        End Sub
-
-        Default Public ReadOnly Property Item(ByVal index As Integer) As Row
+        Default Public ReadOnly Property Item(ByVal index As Integer) As T
             Get
                 Return List(index)
             End Get
         End Property
 
-        Public Function [Get](ByVal index As Integer) As Row
+        Public Function [Get](ByVal index As Integer) As T
             Return List(index)
         End Function
 
@@ -324,17 +320,21 @@ Namespace Global.FarPoint.Win.Spread
                 Return List.Count
             End Get
         End Property
+    End Class
+
+    Public Class RowCollection
+        Inherits ItemCollection(Of Row)
+        Private ReadOnly mSheet As SheetView
+
+        Friend Sub New(ByVal sheet As SheetView)
+            mSheet = sheet
+        End Sub
 
         ''' <summary>Inserts count empty rows at index; the rows from index on move down.</summary>
         Public Sub Add(ByVal index As Integer, ByVal count As Integer)
             For i As Integer = 0 To count - 1
                 List.Insert(index + i, New Row With {.Owner = mSheet})
             Next
-            mSheet.NotifyChanged(True)
-        End Sub
-
-        Public Sub Remove(ByVal index As Integer, ByVal count As Integer)
-            List.RemoveRange(index, count)
             mSheet.NotifyChanged(True)
         End Sub
 
@@ -354,9 +354,9 @@ Namespace Global.FarPoint.Win.Spread
     End Class
 
     Public Class ColumnCollection
+        Inherits ItemCollection(Of Column)
         Private ReadOnly mSheet As SheetView
         Private ReadOnly mHeader As SheetHeader
-        Friend ReadOnly List As New List(Of Column)
 
         ''' <summary>Style every column starts from; the designer sets it.</summary>
         Public ReadOnly Property [Default] As New Column
@@ -365,22 +365,6 @@ Namespace Global.FarPoint.Win.Spread
             mSheet = sheet
             mHeader = header
         End Sub
-
-        Default Public ReadOnly Property Item(ByVal index As Integer) As Column
-            Get
-                Return List(index)
-            End Get
-        End Property
-
-        Public Function [Get](ByVal index As Integer) As Column
-            Return List(index)
-        End Function
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return List.Count
-            End Get
-        End Property
 
         ''' <summary>Inserts count empty columns at index; the cells from index on move right.</summary>
         Public Sub Add(ByVal index As Integer, ByVal count As Integer)
@@ -730,7 +714,6 @@ Namespace Global.FarPoint.Win.Spread
 
         Public ReadOnly Property Sheets As SheetViewCollection
         Public Property VerticalScrollBarPolicy As ScrollBarPolicy
-        Public Property HorizontalScrollBarPolicy As ScrollBarPolicy
         Public Property BorderStyle As BorderStyle = BorderStyle.Fixed3D
 
         Public Event EnterCell As EventHandler(Of EnterCellEventArgs)
@@ -820,7 +803,7 @@ Namespace Global.FarPoint.Win.Spread
                     mHScroll.Maximum = Math.Max(mHScroll.Minimum, sheet.ColumnCount - 1)
                     mHScroll.LargeChange = 1
                     mHScroll.Value = Math.Max(mHScroll.Minimum, Math.Min(GetViewportLeftColumn(0), mHScroll.Maximum))
-                    mHScroll.Visible = HorizontalScrollBarPolicy <> ScrollBarPolicy.Never
+                    mHScroll.Visible = True
                     mVScroll.Minimum = Math.Min(sheet.FrozenRowCount, Math.Max(0, sheet.RowCount - 1))
                     mVScroll.Maximum = Math.Max(mVScroll.Minimum, sheet.RowCount - 1)
                     mVScroll.LargeChange = 1
