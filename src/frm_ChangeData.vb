@@ -881,10 +881,10 @@ Public Class frm_ChangeData
                 Return False
             End If
             If Me.rbnCT_NET.Checked OrElse Me.rbnKBCS.Checked Then
-                ' The last part after splitting on backslashes is the file name. For names shorter
-                ' than 4 characters, Substring throws, and the Catch shows the exception text and
-                ' returns False.
-                strbuf = Me.txtOutPut.Text.Split("\"c)
+                ' The last part after splitting on the platform's directory separator is the file
+                ' name. For names shorter than 4 characters, Substring throws, and the Catch shows
+                ' the exception text and returns False.
+                strbuf = Me.txtOutPut.Text.Split(IO.Path.DirectorySeparatorChar)
                 cim = strbuf(strbuf.Length - 1).Substring(0, 4)
                 If cim <> "cim_" Then
                     MessageBox.Show("ファイル名の先頭に「cim_～」を入れてください", "警告", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -2825,7 +2825,7 @@ Public Class frm_ChangeData
                         .AppendLine(CDB.gcdb_TextNull(frm_SekisanTool.spdSekisanMsg_Sheet1.Cells(Count, 37).Value, 1) & ",") '詳細部位を取得
                         .AppendLine(CDB.gcdb_TextNull(frm_SekisanTool.spdSekisanMsg_Sheet1.Cells(Count, 16).Value, 1) & ",") '集計部位コードを取得
                         .AppendLine(CDB.gcdb_TextNull(frm_SekisanTool.spdSekisanMsg_Sheet1.Cells(Count, 17).Value, 1) & ",") '部位表示順コードを取得
-                        .AppendLine(CDB.gcdb_TextNull(frm_SekisanTool.spdSekisanMsg_Sheet1.Cells(Count, 30).Value, 1) & ",") '補助明細コードを取得
+                        .AppendLine(CDB.gcdb_TextNull(frm_SekisanTool.spdSekisanMsg_Sheet1.Cells(Count, 29).Value, 1) & ",") '補助明細コードを取得
                         .AppendLine(CDB.gcdb_TextNull(frm_SekisanTool.spdSekisanMsg_Sheet1.Cells(Count, 36).Value, 1)) '詳細部位表示順コードを取得
                         .AppendLine(")")
 

@@ -4,19 +4,23 @@ Imports System.Text
 ''' <summary>
 ''' Answers the modal dialogs that a click opens, as a person would: a file dialog gets the next
 ''' path typed into its file name box and its Open/Save button pressed (Cancel when none is left);
-''' a message box is read and its Yes or OK button pressed (No or Cancel where asked).
+''' a message box is read and its Yes or OK button pressed (No or Cancel where asked). A path of
+''' Nothing presses Open/Save on the name the dialog shows. Any other modal form is handed to the
+''' given answer, run from the form's own message loop so that the dialogs it opens are answered too.
 ''' </summary>
 Friend Class Ui
     Public ReadOnly Messages As New List(Of String)
     Private ReadOnly mPaths As New Queue(Of String)
     Private ReadOnly mDone As New HashSet(Of Form)
     Private ReadOnly mButton As String
+    Private ReadOnly mOther As Action(Of Form)
 
-    Private Sub New(ByVal paths As IEnumerable(Of String), ByVal button As String)
+    Private Sub New(ByVal paths As IEnumerable(Of String), ByVal button As String, ByVal other As Action(Of Form))
         For Each p In paths
             mPaths.Enqueue(p)
         Next
         mButton = button
+        mOther = other
     End Sub
 
     ''' <summary>Runs the click, answering what it opens; returns the message boxes' texts.</summary>
@@ -24,8 +28,9 @@ Friend Class Ui
         Return Run(Sub() CType(target, Button).PerformClick(), paths, Nothing)
     End Function
 
-    Public Shared Function Run(ByVal action As Action, ByVal paths As IEnumerable(Of String), ByVal button As String) As List(Of String)
-        Dim ui As New Ui(paths, button)
+    Public Shared Function Run(ByVal action As Action, ByVal paths As IEnumerable(Of String), ByVal button As String,
+                               Optional ByVal other As Action(Of Form) = Nothing) As List(Of String)
+        Dim ui As New Ui(paths, button, other)
         Dim timer As New Timer With {.Interval = 50}
         AddHandler timer.Tick, Sub() ui.Answer()
         timer.Start()
@@ -54,9 +59,13 @@ Friend Class Ui
                     buttons.First(Function(b) b.Text = "Cancel").PerformClick()
                 Else
                     Dim name = f.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
-                    name.Text = mPaths.Dequeue()
+                    Dim typed = mPaths.Dequeue()
+                    If typed IsNot Nothing Then name.Text = typed
                     buttons.First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
                 End If
+            ElseIf mOther IsNot Nothing Then
+                mDone.Add(f)
+                f.BeginInvoke(mOther, f)
             End If
         Next
     End Sub
