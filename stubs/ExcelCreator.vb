@@ -73,7 +73,7 @@ Namespace Global.ExcelCreator
         ''' <summary>Opens templateFile; the book is saved to fileName by CloseBook(True).</summary>
         Public Sub OpenBook(fileName As String, templateFile As String)
             mBook = Nothing
-            Using fs As New FileStream(LocalPath(templateFile), FileMode.Open, FileAccess.Read)
+            Using fs As New FileStream(templateFile, FileMode.Open, FileAccess.Read)
                 mBook = New HSSFWorkbook(fs)
             End Using
             mOutPath = fileName
@@ -96,7 +96,7 @@ Namespace Global.ExcelCreator
                 HSSFFormulaEvaluator.EvaluateAllFormulaCells(book)
             Catch
             End Try
-            Using fs As New FileStream(LocalPath(mOutPath), FileMode.Create, FileAccess.Write)
+            Using fs As New FileStream(mOutPath, FileMode.Create, FileAccess.Write)
                 book.Write(fs)
             End Using
         End Sub
@@ -254,11 +254,6 @@ Namespace Global.ExcelCreator
             End Get
         End Property
 
-        ''' <summary>The forms build paths with "\"; on Linux and macOS that becomes "/".</summary>
-        Private Shared Function LocalPath(path As String) As String
-            If path Is Nothing OrElse IO.Path.DirectorySeparatorChar = "\"c Then Return path
-            Return path.Replace("\"c, IO.Path.DirectorySeparatorChar)
-        End Function
 
         ''' <summary>Gives a cell the style it has with one change made, sharing styles of equal content.</summary>
         Friend Sub ChangeStyle(c As ICell, ch As StyleChange)
