@@ -107,7 +107,6 @@ Namespace Global.FarPoint.Win.Spread
         Private mHorizontal As CellHorizontalAlignment
         Private mVertical As CellVerticalAlignment
         Private mBackColor As Color = Color.Empty
-        Private mLocked As Boolean
 
         Public Property HorizontalAlignment As CellHorizontalAlignment
             Get
@@ -140,13 +139,6 @@ Namespace Global.FarPoint.Win.Spread
         End Property
 
         Public Property Locked As Boolean
-            Get
-                Return mLocked
-            End Get
-            Set(ByVal value As Boolean)
-                mLocked = value
-            End Set
-        End Property
 
         Friend Sub Changed(ByVal layout As Boolean)
             If Owner IsNot Nothing Then Owner.NotifyChanged(layout)
@@ -208,52 +200,39 @@ Namespace Global.FarPoint.Win.Spread
             End Set
         End Property
 
-        ''' <summary>The row header's text: the cell in the last column of the row header.</summary>
+        ''' <summary>The row header's text: the cell in the row header's (only) column.</summary>
         Public Property Label As String
             Get
-                Dim c As Cell = Nothing
-                If HeaderCellMap.TryGetValue(0, c) Then Return c.Text
-                Return ""
+                Return CellIn(HeaderCellMap, 0).Text
             End Get
             Set(ByVal value As String)
-                Friend_HeaderCell(0).Value = value
+                CellIn(HeaderCellMap, 0).Value = value
             End Set
         End Property
 
-        Friend Function Friend_HeaderCell(ByVal column As Integer) As Cell
-            Dim c As Cell = Nothing
-            If Not HeaderCellMap.TryGetValue(column, c) Then
-                c = New Cell With {.Owner = Owner}
-                HeaderCellMap(column) = c
-            End If
-            Return c
-        End Function
-
         Friend Function GetCell(ByVal column As Integer) As Cell
+            Return CellIn(CellMap, column)
+        End Function
+
+        Friend Function GetHeaderCell(ByVal column As Integer) As Cell
+            Return CellIn(HeaderCellMap, column)
+        End Function
+
+        Private Function CellIn(ByVal map As Dictionary(Of Integer, Cell), ByVal column As Integer) As Cell
             Dim c As Cell = Nothing
-            If Not CellMap.TryGetValue(column, c) Then
+            If Not map.TryGetValue(column, c) Then
                 c = New Cell With {.Owner = Owner}
-                CellMap(column) = c
+                map(column) = c
             End If
             Return c
         End Function
 
+        ''' <summary>Moves the cells from column index on count columns to the right.</summary>
         Friend Sub ShiftColumns(ByVal index As Integer, ByVal count As Integer)
-            Shift(CellMap, index, count)
-        End Sub
-
-        Friend Shared Sub Shift(ByVal map As Dictionary(Of Integer, Cell), ByVal index As Integer, ByVal count As Integer)
-            Dim moved As New Dictionary(Of Integer, Cell)
-            For Each kv In map
-                If kv.Key < index Then
-                    moved(kv.Key) = kv.Value
-                ElseIf count > 0 OrElse kv.Key >= index - count Then
-                    moved(kv.Key + count) = kv.Value
-                End If
-            Next
-            map.Clear()
+            Dim moved = CellMap.ToDictionary(Function(kv) If(kv.Key < index, kv.Key, kv.Key + count), Function(kv) kv.Value)
+            CellMap.Clear()
             For Each kv In moved
-                map(kv.Key) = kv.Value
+                CellMap(kv.Key) = kv.Value
             Next
         End Sub
     End Class
@@ -369,10 +348,10 @@ Namespace Global.FarPoint.Win.Spread
         ''' <summary>Inserts count empty columns at index; the cells from index on move right.</summary>
         Public Sub Add(ByVal index As Integer, ByVal count As Integer)
             For i As Integer = 0 To count - 1
-                List.Insert(index + i, New Column With {.Owner = mSheet, .Header = mHeader, .Resizable = [Default].Resizable})
+                List.Insert(index + i, NewColumn())
             Next
             Renumber()
-            mSheet.ShiftColumns(index, count, Me)
+            mSheet.ShiftColumns(index, count)
             mSheet.NotifyChanged(True)
         End Sub
 
@@ -382,12 +361,16 @@ Namespace Global.FarPoint.Win.Spread
                 mSheet.NotifyChanged(True)
             ElseIf value > List.Count Then
                 For i As Integer = List.Count To value - 1
-                    List.Add(New Column With {.Owner = mSheet, .Header = mHeader, .Resizable = [Default].Resizable})
+                    List.Add(NewColumn())
                 Next
                 Renumber()
                 mSheet.NotifyChanged(True)
             End If
         End Sub
+
+        Private Function NewColumn() As Column
+            Return New Column With {.Owner = mSheet, .Header = mHeader, .Resizable = [Default].Resizable}
+        End Function
 
         Private Sub Renumber()
             For i As Integer = 0 To List.Count - 1
@@ -421,9 +404,6 @@ Namespace Global.FarPoint.Win.Spread
     ''' </summary>
     Public Class SheetHeader
         Private ReadOnly mSheet As SheetView
-        Private ReadOnly mIsColumnHeader As Boolean
-        Friend ReadOnly HeaderRows As RowCollection
-        Friend ReadOnly HeaderColumns As ColumnCollection
         Private mVisible As Boolean = True
 
         Public ReadOnly Property Cells As CellCollection
@@ -433,47 +413,37 @@ Namespace Global.FarPoint.Win.Spread
 
         Friend Sub New(ByVal sheet As SheetView, ByVal isColumnHeader As Boolean)
             mSheet = sheet
-            mIsColumnHeader = isColumnHeader
-            HeaderRows = New RowCollection(sheet)
-            HeaderColumns = New ColumnCollection(sheet, Nothing)
+            Rows = New RowCollection(sheet)
+            Columns = New ColumnCollection(sheet, Nothing)
             If isColumnHeader Then
-                HeaderRows.Add(0, 1)
-                Cells = New CellCollection(Function(r, c) HeaderRows(r).GetCell(c))
+                Rows.Add(0, 1)
+                Cells = New CellCollection(Function(r, c) Rows(r).GetCell(c))
             Else
                 AutoText = HeaderAutoText.Numbers
-                HeaderColumns.SetCount(1)
-                HeaderColumns(0).Width = 40
-                Cells = New CellCollection(Function(r, c) mSheet.Rows(r).Friend_HeaderCell(c))
+                Columns.SetCount(1)
+                Columns(0).Width = 40
+                Cells = New CellCollection(Function(r, c) mSheet.Rows(r).GetHeaderCell(c))
             End If
         End Sub
 
         Public ReadOnly Property Rows As RowCollection
-            Get
-                Return HeaderRows
-            End Get
-        End Property
-
         Public ReadOnly Property Columns As ColumnCollection
-            Get
-                Return HeaderColumns
-            End Get
-        End Property
 
         Public Property RowCount As Integer
             Get
-                Return HeaderRows.Count
+                Return Rows.Count
             End Get
             Set(ByVal value As Integer)
-                HeaderRows.SetCount(value)
+                Rows.SetCount(value)
             End Set
         End Property
 
         Public Property ColumnCount As Integer
             Get
-                Return HeaderColumns.Count
+                Return Columns.Count
             End Get
             Set(ByVal value As Integer)
-                HeaderColumns.SetCount(value)
+                Columns.SetCount(value)
             End Set
         End Property
 
@@ -598,12 +568,8 @@ Namespace Global.FarPoint.Win.Spread
             End Set
         End Property
 
-        Friend Sub ShiftColumns(ByVal index As Integer, ByVal count As Integer, ByVal cols As ColumnCollection)
-            If Rows Is Nothing OrElse cols IsNot Columns Then Return
-            For Each r In Rows.List
-                r.ShiftColumns(index, count)
-            Next
-            For Each r In ColumnHeader.HeaderRows.List
+        Friend Sub ShiftColumns(ByVal index As Integer, ByVal count As Integer)
+            For Each r In Rows.List.Concat(ColumnHeader.Rows.List)
                 r.ShiftColumns(index, count)
             Next
         End Sub
@@ -819,8 +785,9 @@ Namespace Global.FarPoint.Win.Spread
         ' Columns shown left to right: the frozen ones, then from the leftmost scrolling column.
         Private Function ShownColumns(ByVal sheet As SheetView) As List(Of Integer)
             Dim shown As New List(Of Integer)
+            Dim left = GetViewportLeftColumn(0)
             For c As Integer = 0 To sheet.ColumnCount - 1
-                If (c < sheet.FrozenColumnCount OrElse c >= GetViewportLeftColumn(0)) AndAlso sheet.Columns(c).Visible Then shown.Add(c)
+                If (c < sheet.FrozenColumnCount OrElse c >= left) AndAlso sheet.Columns(c).Visible Then shown.Add(c)
             Next
             Return shown
         End Function
@@ -828,9 +795,10 @@ Namespace Global.FarPoint.Win.Spread
         Private Function ShownRows(ByVal sheet As SheetView, ByVal height As Integer) As List(Of Integer)
             Dim shown As New List(Of Integer)
             Dim y As Single = 0
+            Dim top = GetViewportTopRow(0)
             For r As Integer = 0 To sheet.RowCount - 1
                 If y > height Then Exit For
-                If (r < sheet.FrozenRowCount OrElse r >= GetViewportTopRow(0)) AndAlso sheet.Rows(r).Visible Then
+                If (r < sheet.FrozenRowCount OrElse r >= top) AndAlso sheet.Rows(r).Visible Then
                     shown.Add(r)
                     y += sheet.Rows(r).Height
                 End If
@@ -841,7 +809,7 @@ Namespace Global.FarPoint.Win.Spread
         Private Function RowHeaderWidth(ByVal sheet As SheetView) As Integer
             If Not sheet.RowHeader.Visible Then Return 0
             Dim w As Single = 0
-            For Each c In sheet.RowHeader.HeaderColumns.List
+            For Each c In sheet.RowHeader.Columns.List
                 If c.Visible Then w += c.Width
             Next
             Return CInt(w)
@@ -850,7 +818,7 @@ Namespace Global.FarPoint.Win.Spread
         Private Function ColumnHeaderHeight(ByVal sheet As SheetView) As Integer
             If Not sheet.ColumnHeader.Visible Then Return 0
             Dim h As Single = 0
-            For Each r In sheet.ColumnHeader.HeaderRows.List
+            For Each r In sheet.ColumnHeader.Rows.List
                 If r.Visible Then h += r.Height
             Next
             Return CInt(h)
