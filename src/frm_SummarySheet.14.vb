@@ -31,6 +31,7 @@ Partial Public Class frm_SummarySheet
 		Dim LowerRow As Integer = 0
 		Dim SumCount As Integer = 0
 		Dim RowCountStart As Integer = 2
+		Dim Ilen As Integer = spd_Lower_Sheet1.Rows.Count
 
 		Try
 
@@ -38,28 +39,30 @@ Partial Public Class frm_SummarySheet
 			' Every call starts on sheet 0. LowerRow counts sheets, not rows.
 			Cell.SheetNo = LowerRow
 			If spd_Lower_Sheet1.Cells(LowRowCount, 8).Value = "工区" Then
-				' Spreadsheet column LowcolCount + 9 maps to Excel column LowerCol, and both move
-				' on together.
+				' LowerCol moves on only for a spreadsheet column that OutRoomInfo writes: one whose
+				' last row (合計) is not "0".
 				While LowcolCount + 9 < spd_Lower_Sheet1.Columns.Count
-					' Each newly started sheet gets a HeyaNM call before any formula is written to
-					' it.
-					If Not LowerCol <= SheetMaxCol Then
-						LowerRow = LowerRow + 1
-						Cell.SheetNo = LowerRow
-						Call HeyaNM(MaxRow, LowRowCount)
-						LowerCol = 8
-						SumCount = SumCount + 1
-					End If
-					CellPos = number2alphabet(LowerCol + 1)
+					If spd_Lower_Sheet1.Cells(Ilen - 1, LowcolCount + 9).Value <> "0" Then
+						' Each newly started sheet gets a HeyaNM call before any formula is written to
+						' it.
+						If Not LowerCol <= SheetMaxCol Then
+							LowerRow = LowerRow + 1
+							Cell.SheetNo = LowerRow
+							Call HeyaNM(MaxRow, LowRowCount)
+							LowerCol = 8
+							SumCount = SumCount + 1
+						End If
+						CellPos = number2alphabet(LowerCol + 1)
 
-					' Columns whose cell in the subtotal row is empty get no formula.
-					If spd_Lower_Sheet1.Cells(LowRowCount, LowcolCount + 9).Value <> "" Then
-						' SUBTOTAL(9, ...) sums the range but skips other SUBTOTAL cells in it, so
-						' lower-level subtotals inside the range are not counted twice.
-						Call Cell.Pos(LowerCol, MaxRow).Func("=subtotal(9," & CellPos & StartTotalKouku & ":" & CellPos & MaxRow & ")", "")
-					End If
+						' Columns whose cell in the subtotal row is empty get no formula.
+						If spd_Lower_Sheet1.Cells(LowRowCount, LowcolCount + 9).Value <> "" Then
+							' SUBTOTAL(9, ...) sums the range but skips other SUBTOTAL cells in it, so
+							' lower-level subtotals inside the range are not counted twice.
+							Call Cell.Pos(LowerCol, MaxRow).Func("=subtotal(9," & CellPos & StartTotalKouku & ":" & CellPos & MaxRow & ")", "")
+						End If
 
-					LowerCol = LowerCol + 1
+						LowerCol = LowerCol + 1
+					End If
 					LowcolCount = LowcolCount + 1
 				End While
 
@@ -79,20 +82,22 @@ Partial Public Class frm_SummarySheet
 
 			ElseIf spd_Lower_Sheet1.Cells(LowRowCount, 8).Value = "ゾーン" Then
 				While LowcolCount + 9 < spd_Lower_Sheet1.Columns.Count
-					If Not LowerCol <= SheetMaxCol Then
-						LowerRow = LowerRow + 1
-						Cell.SheetNo = LowerRow
-						Call HeyaNM(MaxRow, LowRowCount)
-						LowerCol = 8
-						SumCount = SumCount + 1
-					End If
-					CellPos = number2alphabet(LowerCol + 1)
+					If spd_Lower_Sheet1.Cells(Ilen - 1, LowcolCount + 9).Value <> "0" Then
+						If Not LowerCol <= SheetMaxCol Then
+							LowerRow = LowerRow + 1
+							Cell.SheetNo = LowerRow
+							Call HeyaNM(MaxRow, LowRowCount)
+							LowerCol = 8
+							SumCount = SumCount + 1
+						End If
+						CellPos = number2alphabet(LowerCol + 1)
 
-					If spd_Lower_Sheet1.Cells(LowRowCount, LowcolCount + 9).Value <> "" Then
-						Call Cell.Pos(LowerCol, MaxRow).Func("=subtotal(9," & CellPos & StartTotalZone & ":" & CellPos & MaxRow & ")", "")
-					End If
+						If spd_Lower_Sheet1.Cells(LowRowCount, LowcolCount + 9).Value <> "" Then
+							Call Cell.Pos(LowerCol, MaxRow).Func("=subtotal(9," & CellPos & StartTotalZone & ":" & CellPos & MaxRow & ")", "")
+						End If
 
-					LowerCol = LowerCol + 1
+						LowerCol = LowerCol + 1
+					End If
 					LowcolCount = LowcolCount + 1
 				End While
 
@@ -107,20 +112,22 @@ Partial Public Class frm_SummarySheet
 
 			ElseIf spd_Lower_Sheet1.Cells(LowRowCount, 8).Value = "棟" Then
 				While LowcolCount + 9 < spd_Lower_Sheet1.Columns.Count
-					If Not LowerCol <= SheetMaxCol Then
-						LowerRow = LowerRow + 1
-						Cell.SheetNo = LowerRow
-						Call HeyaNM(MaxRow, LowRowCount)
-						LowerCol = 8
-						SumCount = SumCount + 1
-					End If
-					CellPos = number2alphabet(LowerCol + 1)
+					If spd_Lower_Sheet1.Cells(Ilen - 1, LowcolCount + 9).Value <> "0" Then
+						If Not LowerCol <= SheetMaxCol Then
+							LowerRow = LowerRow + 1
+							Cell.SheetNo = LowerRow
+							Call HeyaNM(MaxRow, LowRowCount)
+							LowerCol = 8
+							SumCount = SumCount + 1
+						End If
+						CellPos = number2alphabet(LowerCol + 1)
 
-					If spd_Lower_Sheet1.Cells(LowRowCount, LowcolCount + 9).Value <> "" Then
-						Call Cell.Pos(LowerCol, MaxRow).Func("=subtotal(9," & CellPos & StartTotalTou & ":" & CellPos & MaxRow & ")", "")
-					End If
+						If spd_Lower_Sheet1.Cells(LowRowCount, LowcolCount + 9).Value <> "" Then
+							Call Cell.Pos(LowerCol, MaxRow).Func("=subtotal(9," & CellPos & StartTotalTou & ":" & CellPos & MaxRow & ")", "")
+						End If
 
-					LowerCol = LowerCol + 1
+						LowerCol = LowerCol + 1
+					End If
 					LowcolCount = LowcolCount + 1
 				End While
 				While LowRowCount + 1 < spd_Lower_Sheet1.RowCount
@@ -134,20 +141,22 @@ Partial Public Class frm_SummarySheet
 
 			ElseIf spd_Lower_Sheet1.Cells(LowRowCount, 8).Value = "内外" Then
 				While LowcolCount + 9 < spd_Lower_Sheet1.Columns.Count
-					If Not LowerCol <= SheetMaxCol Then
-						LowerRow = LowerRow + 1
-						Cell.SheetNo = LowerRow
-						Call HeyaNM(MaxRow, LowRowCount)
-						LowerCol = 8
-						SumCount = SumCount + 1
-					End If
-					CellPos = number2alphabet(LowerCol + 1)
+					If spd_Lower_Sheet1.Cells(Ilen - 1, LowcolCount + 9).Value <> "0" Then
+						If Not LowerCol <= SheetMaxCol Then
+							LowerRow = LowerRow + 1
+							Cell.SheetNo = LowerRow
+							Call HeyaNM(MaxRow, LowRowCount)
+							LowerCol = 8
+							SumCount = SumCount + 1
+						End If
+						CellPos = number2alphabet(LowerCol + 1)
 
-					If spd_Lower_Sheet1.Cells(LowRowCount, LowcolCount + 9).Value <> "" Then
-						Call Cell.Pos(LowerCol, MaxRow).Func("=subtotal(9," & CellPos & StartTotalNaigai & ":" & CellPos & MaxRow & ")", "")
-					End If
+						If spd_Lower_Sheet1.Cells(LowRowCount, LowcolCount + 9).Value <> "" Then
+							Call Cell.Pos(LowerCol, MaxRow).Func("=subtotal(9," & CellPos & StartTotalNaigai & ":" & CellPos & MaxRow & ")", "")
+						End If
 
-					LowerCol = LowerCol + 1
+						LowerCol = LowerCol + 1
+					End If
 					LowcolCount = LowcolCount + 1
 				End While
 				While LowRowCount + 1 < spd_Lower_Sheet1.RowCount
@@ -161,20 +170,22 @@ Partial Public Class frm_SummarySheet
 
 			ElseIf spd_Lower_Sheet1.Cells(LowRowCount, 8).Value = "タイプ" Then
 				While LowcolCount + 9 < spd_Lower_Sheet1.Columns.Count
-					If Not LowerCol <= SheetMaxCol Then
-						LowerRow = LowerRow + 1
-						Cell.SheetNo = LowerRow
-						Call HeyaNM(MaxRow, LowRowCount)
-						LowerCol = 8
-						SumCount = SumCount + 1
-					End If
-					CellPos = number2alphabet(LowerCol + 1)
+					If spd_Lower_Sheet1.Cells(Ilen - 1, LowcolCount + 9).Value <> "0" Then
+						If Not LowerCol <= SheetMaxCol Then
+							LowerRow = LowerRow + 1
+							Cell.SheetNo = LowerRow
+							Call HeyaNM(MaxRow, LowRowCount)
+							LowerCol = 8
+							SumCount = SumCount + 1
+						End If
+						CellPos = number2alphabet(LowerCol + 1)
 
-					If spd_Lower_Sheet1.Cells(LowRowCount, LowcolCount + 9).Value <> "" Then
-						Call Cell.Pos(LowerCol, MaxRow).Func("=subtotal(9," & CellPos & StartTotalType & ":" & CellPos & MaxRow & ")", "")
-					End If
+						If spd_Lower_Sheet1.Cells(LowRowCount, LowcolCount + 9).Value <> "" Then
+							Call Cell.Pos(LowerCol, MaxRow).Func("=subtotal(9," & CellPos & StartTotalType & ":" & CellPos & MaxRow & ")", "")
+						End If
 
-					LowerCol = LowerCol + 1
+						LowerCol = LowerCol + 1
+					End If
 					LowcolCount = LowcolCount + 1
 				End While
 				While LowRowCount + 1 < spd_Lower_Sheet1.RowCount
@@ -188,18 +199,20 @@ Partial Public Class frm_SummarySheet
 
 			ElseIf spd_Lower_Sheet1.Cells(LowRowCount, 8).Value = "階" Then
 				While LowcolCount + 9 < spd_Lower_Sheet1.Columns.Count
-					If Not LowerCol <= SheetMaxCol Then
-						LowerRow = LowerRow + 1
-						Cell.SheetNo = LowerRow
-						Call HeyaNM(MaxRow, LowRowCount)
-						LowerCol = 8
-						SumCount = SumCount + 1
+					If spd_Lower_Sheet1.Cells(Ilen - 1, LowcolCount + 9).Value <> "0" Then
+						If Not LowerCol <= SheetMaxCol Then
+							LowerRow = LowerRow + 1
+							Cell.SheetNo = LowerRow
+							Call HeyaNM(MaxRow, LowRowCount)
+							LowerCol = 8
+							SumCount = SumCount + 1
+						End If
+						CellPos = number2alphabet(LowerCol + 1)
+						If spd_Lower_Sheet1.Cells(LowRowCount, LowcolCount + 9).Value <> "" Then
+							Call Cell.Pos(LowerCol, MaxRow).Func("=subtotal(9," & CellPos & StartTotalStep & ":" & CellPos & MaxRow & ")", "")
+						End If
+						LowerCol = LowerCol + 1
 					End If
-					CellPos = number2alphabet(LowerCol + 1)
-					If spd_Lower_Sheet1.Cells(LowRowCount, LowcolCount + 9).Value <> "" Then
-						Call Cell.Pos(LowerCol, MaxRow).Func("=subtotal(9," & CellPos & StartTotalStep & ":" & CellPos & MaxRow & ")", "")
-					End If
-					LowerCol = LowerCol + 1
 					LowcolCount = LowcolCount + 1
 				End While
 
@@ -217,21 +230,23 @@ Partial Public Class frm_SummarySheet
 			' after any 小計 rows have been skipped.
 			If spd_Lower_Sheet1.Cells(LowRowCount, 7).Value = "合計" Then
 				While LowcolCount + 9 < spd_Lower_Sheet1.Columns.Count
-					If Not LowerCol <= SheetMaxCol Then
-						LowerRow = LowerRow + 1
-						Cell.SheetNo = LowerRow
-						Call HeyaNM(MaxRow, LowRowCount)
-						LowerCol = 8
-						SumCount = SumCount + 1
+					If spd_Lower_Sheet1.Cells(Ilen - 1, LowcolCount + 9).Value <> "0" Then
+						If Not LowerCol <= SheetMaxCol Then
+							LowerRow = LowerRow + 1
+							Cell.SheetNo = LowerRow
+							Call HeyaNM(MaxRow, LowRowCount)
+							LowerCol = 8
+							SumCount = SumCount + 1
+						End If
+
+						CellPos = number2alphabet(LowerCol + 1)
+
+						' Every grand-total range starts at Excel row 30 and is written even where the
+						' spreadsheet cell is empty.
+						Call Cell.Pos(LowerCol, MaxRow).Func("=subtotal(9," & CellPos & 30 & ":" & CellPos & MaxRow & ")", "")
+
+						LowerCol = LowerCol + 1
 					End If
-
-					CellPos = number2alphabet(LowerCol + 1)
-
-					' Every grand-total range starts at Excel row 30 and is written even where the
-					' spreadsheet cell is empty.
-					Call Cell.Pos(LowerCol, MaxRow).Func("=subtotal(9," & CellPos & 30 & ":" & CellPos & MaxRow & ")", "")
-
-					LowerCol = LowerCol + 1
 					LowcolCount = LowcolCount + 1
 				End While
 			End If

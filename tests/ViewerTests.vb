@@ -29,11 +29,11 @@ Public Class ViewerTests
         End Get
     End Property
 
-    ''' <summary>Loads Lines() and one 躯体 line, checks them and presses ビューワ.</summary>
-    Friend Shared Function OpenViewer() As frm_SummarySheet
+    ''' <summary>Loads Lines() and one 躯体 line in A工区, checks them and presses ビューワ.</summary>
+    Friend Shared Function OpenViewer(Optional ByVal kutaiNaigai As String = "9") As frm_SummarySheet
         Main.Show()
         Dim all = Lines()
-        all.Add(Ui.Line(New Dictionary(Of Integer, String) From {{0, "K1"}, {4, "A工区"}, {6, "Z1"}, {8, "本棟"}, {9, "9"}, {11, "T1"},
+        all.Add(Ui.Line(New Dictionary(Of Integer, String) From {{0, "K1"}, {4, "A工区"}, {6, "Z1"}, {8, "本棟"}, {9, kutaiNaigai}, {11, "T1"},
                         {14, "1F"}, {15, "1"}, {16, ""}, {18, "S01"}, {20, "スラブ"}, {21, "100"}, {22, "室1"}, {23, "R1"}, {24, "1"}}))
         Ui.Click(Main.cmd_InputFileNameRefer, Ui.WriteCsv("a.csv", all))
         Ui.Click(Main.cmd_ChkData)
@@ -189,6 +189,46 @@ Public Class ViewerTests
             Assert.Equal({"1F:小計", "SUBTOTAL(9,I12:I12)"}, {text(12, 7), text(12, 8)})
             Assert.Equal({"A工区:小計", "SUBTOTAL(9,I12:I37)"}, {text(37, 7), text(37, 8)})
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub PrintAtANodeLeavesOutAnEmptyPartAndKeepsTheSubtotalsUnderTheirParts()
+        Dim target = Path.Combine(Path.GetTempPath(), "集計表_" & Guid.NewGuid().ToString("N") & ".xls")
+        ' With 内外 1 the 躯体 column comes first; under B工区 it has no quantity, so 印刷 leaves it out.
+        Dim viewer = OpenViewer("1")
+        Dim expected As New List(Of String)
+        Try
+            Dim root = viewer.tre_Tree.Nodes(0)
+            ClickNode(viewer, root)
+            root.Expand()
+            ClickNode(viewer, root.Nodes(1))
+            With viewer.spd_Lower_Sheet1
+                Dim parts = Enumerable.Range(9, .ColumnCount - 9).Where(Function(c) .Cells(.RowCount - 1, c).Text <> "0").ToList()
+                Assert.Equal({10, 11, 12, 13}, parts)
+                For r = 0 To .RowCount - 1
+                    If .Rows(r).Visible AndAlso .Cells(r, 7).Text Like "*計" Then
+                        expected.Add(.Cells(r, 7).Text & "|" & String.Join("|", parts.Select(Function(c) If(.Cells(r, c).Text = "", "", CDbl(.Cells(r, c).Text).ToString()))).TrimEnd("|"c))
+                    End If
+                Next
+            End With
+            Assert.Equal({"集計表.xls を作成しました。"}, Ui.Click(viewer.btnPrint, target))
+        Finally
+            CloseAll(viewer)
+        End Try
+        Dim printed As New List(Of String)
+        Using stream = File.OpenRead(target)
+            Dim book = New NPOI.HSSF.UserModel.HSSFWorkbook(stream)
+            Dim evaluator = New NPOI.HSSF.UserModel.HSSFFormulaEvaluator(book)
+            Dim sheet = book.GetSheetAt(0)
+            For r = 11 To sheet.LastRowNum
+                Dim row = sheet.GetRow(r)
+                If row?.GetCell(7) Is Nothing OrElse Not row.GetCell(7).ToString() Like "*計" Then Continue For
+                Dim text = Function(c As Integer) If(row.GetCell(c)?.CellType = NPOI.SS.UserModel.CellType.Formula, evaluator.Evaluate(row.GetCell(c)).NumberValue.ToString(), If(row.GetCell(c)?.ToString(), ""))
+                printed.Add(row.GetCell(7).ToString() & "|" & String.Join("|", Enumerable.Range(8, row.LastCellNum - 8).Select(text)).TrimEnd("|"c))
+            Next
+        End Using
+        Assert.Contains("B工区:小計|120|140|120|140", expected)
+        Assert.Equal(expected, printed)
     End Sub
 
     <Fact>
