@@ -26,7 +26,6 @@ Namespace Global.FarPoint.Win.Spread.Model
 
     Public Class SheetSelectionModel
         Public Property LeadRow As Integer = -1
-        Public Property LeadColumn As Integer = -1
     End Class
 
     Public Class SheetModels
@@ -631,11 +630,9 @@ Namespace Global.FarPoint.Win.Spread
 
     Public Class LeftChangeEventArgs
         Inherits EventArgs
-        Public ReadOnly Property OldLeft As Integer
         Public ReadOnly Property NewLeft As Integer
 
-        Public Sub New(ByVal oldLeft As Integer, ByVal newLeft As Integer)
-            Me.OldLeft = oldLeft
+        Public Sub New(ByVal newLeft As Integer)
             Me.NewLeft = newLeft
         End Sub
     End Class
@@ -726,7 +723,7 @@ Namespace Global.FarPoint.Win.Spread
             Dim oldLeft = GetViewportLeftColumn(viewport)
             mLeftColumn = newLeft
             UpdateLayout()
-            If newLeft <> oldLeft Then RaiseEvent LeftChange(Me, New LeftChangeEventArgs(oldLeft, newLeft))
+            If newLeft <> oldLeft Then RaiseEvent LeftChange(Me, New LeftChangeEventArgs(newLeft))
         End Sub
 
         ''' <summary>Makes row the topmost scrolling row shown.</summary>
@@ -966,7 +963,6 @@ Namespace Global.FarPoint.Win.Spread
                 sheet.ActiveRowIndex = row
                 sheet.ActiveColumnIndex = column
                 sheet.Models.Selection.LeadRow = row
-                sheet.Models.Selection.LeadColumn = column
                 Invalidate()
                 RaiseEvent EnterCell(Me, New EnterCellEventArgs(row, column))
             End If

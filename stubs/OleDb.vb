@@ -127,14 +127,6 @@ Namespace Global.System.Data.OleDb
                 Throw New OleDbException(ex.Message, ex)
             End Try
         End Sub
-
-        Public Sub Rollback()
-            Try
-                SqliteTransaction.Rollback()
-            Catch ex As SqliteException
-                Throw New OleDbException(ex.Message, ex)
-            End Try
-        End Sub
     End Class
 
     ''' <summary>
@@ -260,19 +252,17 @@ Namespace Global.System.Data.OleDb
         Friend ReadOnly Items As New List(Of OleDbParameter)()
 
         Public Function AddWithValue(ByVal parameterName As String, ByVal value As Object) As OleDbParameter
-            Dim parameter As New OleDbParameter(parameterName, value)
+            Dim parameter As New OleDbParameter(value)
             Items.Add(parameter)
             Return parameter
         End Function
     End Class
 
     Public Class OleDbParameter
-        Public Sub New(ByVal parameterName As String, ByVal value As Object)
-            Me.ParameterName = parameterName
+        Public Sub New(ByVal value As Object)
             Me.Value = value
         End Sub
 
-        Public Property ParameterName As String
         Public Property Value As Object
     End Class
 
