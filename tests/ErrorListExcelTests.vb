@@ -34,12 +34,14 @@ Public Class ErrorListExcelTests
 
     <Fact>
     Public Sub CancelledDialogWritesNothing()
+        ' Only the lists that btnErrorExl_Click would write there: Mono's dialog adds ~/.recently-used on its own.
         Dim folder = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
-        Dim before = If(Directory.Exists(folder), Directory.GetFiles(folder).Length, 0)
+        Dim lists = Function() If(Directory.Exists(folder), Directory.GetFiles(folder, "エラーリスト_*.xls").Length, 0)
+        Dim before = lists()
         Using form = CheckedWithErrors()
             Assert.Empty(Ui.Click(form.btnErrorExl))
         End Using
-        Assert.Equal(before, If(Directory.Exists(folder), Directory.GetFiles(folder).Length, 0))
+        Assert.Equal(before, lists())
     End Sub
 
 End Class
