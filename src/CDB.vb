@@ -26,21 +26,23 @@ Public Class CDB
                     gcdb_TextNull = "'" & Replace(istr_Text, "'", "''") & "'"
                 Case 2
                     ' 数字の時
-                    gcdb_TextNull = istr_Text
                     If istr_Text = "" Then
                         ' Empty numeric text becomes 0 so the SQL still has a value in that
                         ' position.
                         gcdb_TextNull = 0
+                    Else
+                        ' Text that is not a number throws here and gives '' below.
+                        gcdb_TextNull = CStr(CDec(istr_Text))
                     End If
                 Case 4
                     ' Wraps the text in % wildcards for a LIKE match, e.g. abc becomes '%abc%'.
                     gcdb_TextNull = "'%" & Replace(istr_Text, "'", "''") & "%'"
                 Case Else
                     ' 日付型の時
-                    If String.Format(istr_Text, "YYYY/MM/DD HH:NN") = " " Then
+                    If istr_Text = "" Then
                         gcdb_TextNull = "Null"
                     Else
-                        gcdb_TextNull = "'" & String.Format(istr_Text, "YYYY/MM/DD HH:mm:ss") & "'"
+                        gcdb_TextNull = "'" & Format(CDate(istr_Text), "yyyy/MM/dd HH:mm:ss") & "'"
                     End If
             End Select
         Catch ex As Exception
@@ -92,6 +94,7 @@ Public Class CDB
 
             m_DataConnection.Open()
         Catch ex As InvalidOperationException
+            Console.WriteLine(ex.Message)
         Catch ex As OleDbException
             ' The error is only logged, so callers must check that the returned connection is not
             ' Nothing and is open.

@@ -148,7 +148,8 @@ Public Class CPrinter
 #Region "プリンタのステータスをチェック"
     ''' <summary>
     ''' Each Case matches one exact value, not a single bit. A status with two flags set, such as
-    ''' printing plus paper jam (1024 + 8 = 1032), matches no Case and falls to Case Else.
+    ''' printing plus paper jam (1024 + 8 = 1032), falls to Case Else and gives the message of its
+    ''' lowest flag, here 紙詰まり.
     ''' </summary>
     Public Shared Function gco_GetPrinterMessage(ByVal pstr_Status As String)
 
@@ -224,9 +225,14 @@ Public Class CPrinter
             Case PRINTER_STATUS_WARMING_UP
                 cstr_prnmsg = "ワームアップ中"
 
-            ' Zero and any value not listed above give 正常.
+            ' Zero and any single flag not listed above give 正常.
             Case Else
-                cstr_prnmsg = "正常"
+                Dim lng_Status As Long = Val(pstr_Status)
+                If (lng_Status And -lng_Status) = lng_Status Then
+                    cstr_prnmsg = "正常"
+                Else
+                    cstr_prnmsg = gco_GetPrinterMessage(lng_Status And -lng_Status)
+                End If
 
         End Select
 

@@ -44,7 +44,7 @@ Public Class CText
                 Return ""
             ElseIf IsDBNull(iobj_Data) Then
                 Return ""
-            ElseIf iobj_Data = "なし" Then
+            ElseIf Convert.ToString(iobj_Data) = "なし" Then
                 Return ""
             Else
                 Return Convert.ToString(iobj_Data)
@@ -63,8 +63,8 @@ Public Class CText
 
         Try
             ' The comparison is late-bound, so Nothing, 0 and "0" all count as zero and give
-            ' blank. Other values are returned as text.
-            If iobj_Data = 0 Then
+            ' blank. Other values, text that is not a number too, are returned as text.
+            If IsNothing(iobj_Data) OrElse (IsNumeric(iobj_Data) AndAlso iobj_Data = 0) Then
                 gco_NULL = ""
             Else
                 gco_NULL = iobj_Data

@@ -120,7 +120,7 @@ Public Class frm_SekisanTool
             If spdSekisanMsg.Visible = True Then
                 Cursor.Current = Cursors.WaitCursor
                 If txtFile.Text.Count = 0 Then
-                    While DispIcount < strCSV.Count - 1
+                    While DispIcount < strCSV.Count
                         ' Pads the row number to four characters so that lines align. Row 1
                         ' becomes "   1行 ", row 10 "  10行 ", row 100 " 100行 ", and rows from 1000
                         ' on get no padding.
@@ -868,8 +868,9 @@ Public Class frm_SekisanTool
 
     End Sub
     ''' <summary>
-    ''' Accepts 1, 2 or 9. Select Case compares the String against Integer cases numerically, so
-    ''' "01" also matches 1. Any other value writes an error into row ErrRowCount and returns False.
+    ''' Accepts 1, 2 or 9. Select Case on a String compares the Integer cases as text, so "01" and
+    ''' text that is not a number match none. Any other value writes an error into row ErrRowCount
+    ''' and returns False.
     ''' The caller moves the counter on.
     ''' </summary>
     Private Function IsNaiGaiCheck(NaiGai As String, ErrRowCount As Integer, i As Integer) As Boolean
@@ -895,7 +896,7 @@ Public Class frm_SekisanTool
 
     End Function
     ''' <summary>
-    ''' Same rule and same accepted values as IsNaiGaiCheck. The value is compared numerically after
+    ''' Same rule and same accepted values as IsNaiGaiCheck. The value is compared as text after
     ''' Trim. This is only called once IsNullCheck has passed, so the value is never empty here.
     ''' </summary>
     Private Function IsKtaiSiageCheck(KtaiSiage As String, ErrRowCount As Integer, i As Integer) As Boolean
@@ -925,7 +926,7 @@ Public Class frm_SekisanTool
     End Function
     ''' <summary>
     ''' An empty code is accepted; whether it is allowed is decided by the caller. Other values are
-    ''' compared numerically against the listed codes, so "0100" matches 100.
+    ''' compared as text against the listed codes, so "0100" does not match 100.
     ''' </summary>
     Private Function IsKutaiNameCheck(KutaiName As String, ErrRowCount As Integer, i As Integer) As Boolean
 
@@ -964,8 +965,8 @@ Public Class frm_SekisanTool
         End Try
     End Function
     ''' <summary>
-    ''' An empty code is accepted. Non-empty values are compared numerically with the listed codes,
-    ''' for example "1000" or "8100".
+    ''' An empty code is accepted. Non-empty values are compared as text with the listed codes, for
+    ''' example "1000" or "8100".
     ''' </summary>
     Private Function IsBubunCheck(Bubun As String, ErrRowCount As Integer, i As Integer) As Boolean
         Try
@@ -1010,8 +1011,8 @@ Public Class frm_SekisanTool
         End Try
     End Function
     ''' <summary>
-    ''' Compared as text against the 2xxx constants, with no Trim and no numeric conversion. The
-    ''' value must be exactly one of the four-character codes, for example "2010".
+    ''' Compared as text against the 2xxx and 1xxx constants, with no Trim and no numeric conversion.
+    ''' The value must be exactly one of the four-character codes, for example "2010" or "1100".
     ''' </summary>
     Private Function IsSumBuiCheck(SumBui As String, ErrRowCount As Integer, i As Integer) As Boolean
         Try
@@ -1038,6 +1039,9 @@ Public Class frm_SekisanTool
                 Case KaiKoubu
                     Return True
                 Case SonotaSiage
+                    Return True
+                Case Kiso, Dkiso, Nkiso, Teiban, KisoDai, KisoSyou, KisoHasira, Hasira, MaHasira, DaiTou, SyouTou,
+                     KKabe, Surabu, TikaGai, Kaidan, Parapetto, Balukoni, Bures, Zatu, Doma, KSonota
                     Return True
 
             End Select
@@ -1261,7 +1265,7 @@ Public Class frm_SekisanTool
                 ' file.
                 txtFile.Text = String.Empty
                 spdSekisanMsg_Sheet1.Rows().Clear()
-                While IsCSVSekisanCnt < strCSV.Count - 1
+                While IsCSVSekisanCnt < strCSV.Count
                     With spdSekisanMsg_Sheet1
                         Dim TextStr As String = strCSV(IsCSVSekisanCnt)
                         ' Splits on every comma and strips double quotes only afterwards. A field

@@ -16,11 +16,11 @@ Public Class frm_StBar
 		InitializeComponent()
 
 		'フォームタイトルセット
-		lsTitle = "ファイルを取り込んでいます"
+		If lsTitle = "" Then lsTitle = "ファイルを取り込んでいます"
 		Me.Text = lsTitle
 
 		'プロセス名称セット
-		lsProcessName = "しばらくお待ちください..."
+		If lsProcessName = "" Then lsProcessName = "しばらくお待ちください..."
 		Me.cap_Process.Text = lsProcessName
 
 		'MAXカウントセット
@@ -37,9 +37,10 @@ Public Class frm_StBar
 		If plngMaxCnt = 0 Then
 			plngMaxCnt = 1
 		End If
-		' This is a percentage of plngMaxCnt, so 30 of 120 gives 25. A ratio above 100 shows the
-		' raw count instead, and a zero maximum counts as 1.
-		Me.ProgressBar.Value = IIf((((liDataCnt / plngMaxCnt) * 100) > 100), liDataCnt, ((liDataCnt / plngMaxCnt) * 100))
+		' This is a percentage of plngMaxCnt, so 30 of 120 gives 25. A ratio above 100 shows a
+		' full bar, and a zero maximum counts as 1.
+		Me.ProgressBar.Value = IIf((((liDataCnt / plngMaxCnt) * 100) > 100), 100, ((liDataCnt / plngMaxCnt) * 100))
+		Me.cap_Process.Text = lsProsName
 		Me.Refresh()
 	End Sub
 

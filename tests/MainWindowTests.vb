@@ -9,7 +9,7 @@ Public Class MainWindowTests
     End Function
 
     <Fact>
-    Public Sub ReferLoadsOneRowPerLineBeforeTheLast()
+    Public Sub ReferLoadsOneRowPerLine()
         Dim file = Ui.WriteCsv("工事A.csv", {Ui.Line(Nothing), Ui.Line(New Dictionary(Of Integer, String) From {{0, "M002"}})})
         Using form As New frm_SekisanTool()
             Load(form, file)

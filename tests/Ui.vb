@@ -70,12 +70,12 @@ Friend Class Ui
         Next
     End Sub
 
-    ''' <summary>A Shift_JIS CSV of the given lines and a closing line, in a new folder.</summary>
+    ''' <summary>A Shift_JIS CSV of the given lines, in a new folder.</summary>
     Public Shared Function WriteCsv(ByVal name As String, ByVal lines As IEnumerable(Of String)) As String
         Dim folder = Path.Combine(Path.GetTempPath(), "sekisan-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         Dim file = Path.Combine(folder, name)
-        IO.File.WriteAllLines(file, lines.Concat({"EOF"}), Encoding.GetEncoding("shift_jis"))
+        IO.File.WriteAllLines(file, lines, Encoding.GetEncoding("shift_jis"))
         Return file
     End Function
 
