@@ -403,6 +403,9 @@ Public Class frm_ChangeData
                     Next
 
                 End While
+                If NaiGai <> "" Then
+                    CISumCommentRow(objSW, CountKamoku, MeisaiRow, NaiGai)
+                End If
                 ' This closes the cim file before objSW is pointed at the cih file.
                 .Close()
             End With
@@ -535,7 +538,9 @@ Public Class frm_ChangeData
                 ' After the last row, the open section subtotal, the last category total, the 種目
                 ' total and the project total are written in that order. This closes the nesting
                 ' started by the header rows.
-                SumCommentRow(objSW, CountKamoku, MeisaiRowNo, NaiGai)
+                If NaiGai <> "" Then
+                    SumCommentRow(objSW, CountKamoku, MeisaiRowNo, NaiGai)
+                End If
                 SumKamokuRow(objSW, CountKamoku, KeepKamoku)
                 SumSyumokuRow(objSW)
                 SumKoujiNameRow(objSW)
@@ -654,7 +659,9 @@ Public Class frm_ChangeData
 
                 End While
 
-                SumCommentRow(objSW, CountKamoku, MeisaiRow, NaiGai)
+                If NaiGai <> "" Then
+                    SumCommentRow(objSW, CountKamoku, MeisaiRow, NaiGai)
+                End If
                 ExSumKamokuRow(objSW, CountKamoku, KeepKamoku)
                 ExSumSyumokuRow(objSW)
                 ExSumKoujiNameRow(objSW)

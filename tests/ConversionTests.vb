@@ -28,11 +28,11 @@ Public Class ConversionTests
         Item("M002", "1", "0100", "内装", "タイル", "300角", "5", "2", "m2"),
         Item("M004", "2", "0100", "内装", "塗装", "EP", "3", "1", "m2")}
 
-    ''' <summary>The program's main window with the lines loaded from 工事.csv and checked.</summary>
-    Private Shared Function Checked() As frm_SekisanTool
+    ''' <summary>The program's main window with the lines (or Lines) loaded from 工事.csv and checked.</summary>
+    Private Shared Function Checked(Optional ByVal csv As String() = Nothing) As frm_SekisanTool
         Dim main = 建築積算データチェックツール.My.MyProject.Forms.frm_SekisanTool
         main.Show()
-        Ui.Click(main.cmd_InputFileNameRefer, Ui.WriteCsv("工事.csv", Lines))
+        Ui.Click(main.cmd_InputFileNameRefer, Ui.WriteCsv("工事.csv", If(csv, Lines)))
         Assert.Equal({"エラーはありませんでした"}, Ui.Click(main.cmd_ChkData))
         Return main
     End Function
@@ -44,8 +44,8 @@ Public Class ConversionTests
     End Function
 
     ''' <summary>Fills in the work name and format, presses OK, then closes the dialog.</summary>
-    Private Shared Function Write(ByVal format As Func(Of frm_ChangeData, RadioButton)) As List(Of String)
-        Using main = Checked()
+    Private Shared Function Write(ByVal format As Func(Of frm_ChangeData, RadioButton), Optional ByVal csv As String() = Nothing) As List(Of String)
+        Using main = Checked(csv)
             Return Convert(main, Sub(d)
                                      d.txtWorkName.Text = "工事"
                                      format(d).Checked = True
@@ -109,7 +109,7 @@ Public Class ConversionTests
         Assert.Equal({"0001|00|||建築工事|1", "00010001|00|||内装|1",
                       "000100010001|80|(外部)|||", "000100010002|00|タイル|300角||20", "000100010003|90|外部計|||",
                       "000100010004|80|(内部)|||", "000100010005|00|塗装|EP||10", "000100010006|90|内部計|||",
-                      "00010002|00|||外装|1", "000100020001|80|(内部)|||", "000100020002|00|巾木|H60||12.5"},
+                      "00010002|00|||外装|1", "000100020001|80|(内部)|||", "000100020002|00|巾木|H60||12.5", "000100020003|90|内部計|||"},
                      Fields(folder & "cim_工事.txt", ControlChars.Tab, 0, 4, 5, 6, 7, 9))
         Dim cih = IO.File.ReadAllText(folder & "cih_工事.txt", ShiftJis).Split(ControlChars.Tab)
         Assert.Equal({"00001", "0305", Now.ToString("yyyyMMdd")}, cih.Take(3))
@@ -140,6 +140,21 @@ Public Class ConversionTests
         Dim rows = IO.File.ReadAllLines(folder & "cim_工事.csv", ShiftJis).Select(Function(r) r.Split(","c)).ToArray()
         Assert.Equal({"QUOKEN02.00", "0100", "0100"}, {rows(0)(32), rows(2)(30), rows(4)(27)})
         Assert.Equal("工事", IO.File.ReadAllText(folder & "cih_工事.csv", ShiftJis).Split(","c)(15))
+    End Sub
+
+    <Fact>
+    Public Sub LastCategoryOfCode9RowsOnlyEndsWithItsTotals()
+        ' 雑 0300 has only 内部/外部 9 rows, so it opens no section and closes none.
+        Dim csv = Lines.Concat({Item("M007", "9", "0300", "雑", "養生", "", "4", "", "式")}).ToArray()
+        Assert.Equal("BCS.CSV ファイルのデータ変換が終了しました。", Write(Function(d) d.rbnBCS, csv).Last())
+        Assert.Equal({"2|2|3|T|外装計", "2|3|2|P|雑", "2|3|3|D|養生", "2|3|3|T|雑計", "2||2|T|建築工事計", "1|||T|工事計"},
+                     Fields(frm_SekisanTool.CarentFolName & "BCS.CSV", ","c, 0, 1, 7, 9, 10).Skip(14))
+        Assert.Equal("BCS.CSV 互換中間ファイルのデータ変換が終了しました。", Write(Function(d) d.rbnKBCS, csv).Last())
+        Assert.Equal({"T|外装計", "P|雑", "D|養生", "T|雑計", "T|建築工事計", "P|工事計"},
+                     Fields(frm_SekisanTool.CarentFolName & "cim_工事.csv", ","c, 9, 10).Skip(14))
+        Assert.Equal("CI-NET LiteS 互換中間ファイルのデータ変換が終了しました。", Write(Function(d) d.rbnCT_NET, csv).Last())
+        Assert.Equal({"00010003|00|||雑|1", "000100030001|00|養生|||4"},
+                     Fields(frm_SekisanTool.CarentFolName & "cim_工事.txt", ControlChars.Tab, 0, 4, 5, 6, 7, 9).Skip(12))
     End Sub
 
     <Fact>
