@@ -2210,7 +2210,7 @@ Public Class frm_ChangeData
             .Write(","c)
             .Write("")      '8
             .Write(","c)
-            .Write("P")     '9
+            .Write("T")     '9
             .Write(","c)
             .Write(Me.txtWorkName.Text & "計")   '10
             .Write(","c)

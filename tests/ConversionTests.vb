@@ -135,7 +135,7 @@ Public Class ConversionTests
         Dim folder = frm_SekisanTool.CarentFolName
         Assert.Equal({"P|工事|1", "P|建築工事|1", "P|内装|1", "A|(外部)|", "D|タイル|20", "S|外部計|",
                       "A|(内部)|", "D|塗装|10", "S|内部計|", "T|内装計|", "P|外装|1", "A|(内部)|", "D|巾木|12.5",
-                      "S|内部計|", "T|外装計|", "T|建築工事計|", "P|工事計|"},
+                      "S|内部計|", "T|外装計|", "T|建築工事計|", "T|工事計|"},
                      Fields(folder & "cim_工事.csv", ","c, 9, 10, 12))
         Dim rows = IO.File.ReadAllLines(folder & "cim_工事.csv", ShiftJis).Select(Function(r) r.Split(","c)).ToArray()
         Assert.Equal({"QUOKEN02.00", "0100", "0100"}, {rows(0)(32), rows(2)(30), rows(4)(27)})
@@ -150,7 +150,7 @@ Public Class ConversionTests
         Assert.Equal({"2|2|3|T|外装計", "2|3|2|P|雑", "2|3|3|D|養生", "2|3|3|T|雑計", "2||2|T|建築工事計", "1|||T|工事計"},
                      Fields(frm_SekisanTool.CarentFolName & "BCS.CSV", ","c, 0, 1, 7, 9, 10).Skip(14))
         Assert.Equal("BCS.CSV 互換中間ファイルのデータ変換が終了しました。", Write(Function(d) d.rbnKBCS, csv).Last())
-        Assert.Equal({"T|外装計", "P|雑", "D|養生", "T|雑計", "T|建築工事計", "P|工事計"},
+        Assert.Equal({"T|外装計", "P|雑", "D|養生", "T|雑計", "T|建築工事計", "T|工事計"},
                      Fields(frm_SekisanTool.CarentFolName & "cim_工事.csv", ","c, 9, 10).Skip(14))
         Assert.Equal("CI-NET LiteS 互換中間ファイルのデータ変換が終了しました。", Write(Function(d) d.rbnCT_NET, csv).Last())
         Assert.Equal({"00010003|00|||雑|1", "000100030001|00|養生|||4"},
