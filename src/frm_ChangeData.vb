@@ -269,7 +269,7 @@ Public Class frm_ChangeData
                     End If
                 Case Me.rbnKBCS.Checked
                     If OutPutExBCS(strfilecname) Then
-                        MessageBox.Show(rbnKBCS.Text & "のデータ変換が終了しました。", "情報", MessageBoxButtons.OK, MessageBoxIcon.Question)
+                        MessageBox.Show(rbnKBCS.Text & "のデータ変換が終了しました。", "情報", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Else
                         MessageBox.Show(rbnKBCS.Text & "のデータ変換が異常終了しました。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Exit Sub
@@ -412,10 +412,11 @@ Public Class frm_ChangeData
 
 
             'cihファイル
-            FilePath = Replace(FilePath, "cim", "cih")
+            FilePath = IO.Path.Combine(IO.Path.GetDirectoryName(FilePath), Replace(IO.Path.GetFileName(FilePath), "cim", "cih"))
 
-            ' The cih path is the cim path with "cim" replaced by "cih". fncInputCheck requires
-            ' the file name to start with "cim_", so the two names always differ.
+            ' The cih path is the cim path with "cim" replaced by "cih" in the file name only.
+            ' fncInputCheck requires the file name to start with "cim_", so the two names always
+            ' differ.
             objSW = New System.IO.StreamWriter(FilePath, False, objEncoding)
 
             ' AllInfoRow closes the writer itself.
@@ -668,7 +669,7 @@ Public Class frm_ChangeData
                 .Close()
 
                 'cihファイル
-                FilePath = Replace(FilePath, "cim", "cih")
+                FilePath = IO.Path.Combine(IO.Path.GetDirectoryName(FilePath), Replace(IO.Path.GetFileName(FilePath), "cim", "cih"))
 
                 ' The With block captured the cim writer when it started, so the leading-dot calls
                 ' still refer to that closed writer. The cih writer is reached only through objSW,
