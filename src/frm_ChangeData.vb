@@ -232,9 +232,11 @@ Public Class frm_ChangeData
             ocmd_SelectCommand = New System.Data.OleDb.OleDbCommand(strSQL.ToString(), m_DataConnection)
             ocmd_SelectCommand.ExecuteNonQuery()
 
-            ' This must run after the delete and before any export. Its errors only show a
-            ' message, so an export can still run on a partly filled table.
-            InsertBcsTBL()
+            ' This must run after the delete and before any export. After an error it has shown,
+            ' nothing is exported from the partly filled table.
+            If Not InsertBcsTBL() Then
+                Exit Sub
+            End If
 
             strSQL = GetDataSql()
 
@@ -285,6 +287,8 @@ Public Class frm_ChangeData
             ' Resets the wait cursor set in fncInputCheck. The Exit Sub paths inside the Try also
             ' pass through here.
             Cursor.Current = System.Windows.Forms.Cursors.Default
+            If Not odta_SelectAdapter Is Nothing Then odta_SelectAdapter.Close()
+            If Not m_DataConnection Is Nothing Then m_DataConnection.Close()
 
         End Try
     End Sub
@@ -427,6 +431,9 @@ Public Class frm_ChangeData
             MsgBox(ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical)
             Return False
 
+        Finally
+            If Not objSW Is Nothing Then objSW.Close()
+            If Not odta_SelectAdapter Is Nothing Then odta_SelectAdapter.Close()
         End Try
     End Function
 
@@ -554,6 +561,9 @@ Public Class frm_ChangeData
             MsgBox(ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical)
             Return False
 
+        Finally
+            If Not objSW Is Nothing Then objSW.Close()
+            If Not odta_SelectAdapter Is Nothing Then odta_SelectAdapter.Close()
         End Try
     End Function
 
@@ -686,7 +696,8 @@ Public Class frm_ChangeData
             Return False
 
         Finally
-
+            If Not objSW Is Nothing Then objSW.Close()
+            If Not odta_SelectAdapter Is Nothing Then odta_SelectAdapter.Close()
         End Try
     End Function
 
@@ -2455,7 +2466,7 @@ Public Class frm_ChangeData
     ''' BCS出力TBLへセット
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub InsertBcsTBL()
+    Private Function InsertBcsTBL() As Boolean
         ' Copies the checked sheet rows into the BCS table, one record per detail ID in column 0.
         ' Rows that share an ID must sit next to each other. Only the first row of a run inserts a
         ' record, and the rows after it only supply spec columns. If an ID shows up again after a
@@ -2857,12 +2868,13 @@ Public Class frm_ChangeData
 
         Catch ex As Exception
 
-            ' An error here only shows a message. btnOK_Click still goes on to export whatever
-            ' rows reached the table.
+            ' An error here shows a message and returns False, so btnOK_Click exports nothing.
             MsgBox(ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical)
+            Return False
 
         End Try
-    End Sub
+        Return True
+    End Function
 
 #End Region
 
