@@ -232,9 +232,11 @@ Public Class frm_ChangeData
             ocmd_SelectCommand = New System.Data.OleDb.OleDbCommand(strSQL.ToString(), m_DataConnection)
             ocmd_SelectCommand.ExecuteNonQuery()
 
-            ' This must run after the delete and before any export. Its errors only show a
-            ' message, so an export can still run on a partly filled table.
-            InsertBcsTBL()
+            ' This must run after the delete and before any export. After an error it has shown,
+            ' nothing is exported from the partly filled table.
+            If Not InsertBcsTBL() Then
+                Exit Sub
+            End If
 
             strSQL = GetDataSql()
 
@@ -269,7 +271,7 @@ Public Class frm_ChangeData
                     End If
                 Case Me.rbnKBCS.Checked
                     If OutPutExBCS(strfilecname) Then
-                        MessageBox.Show(rbnKBCS.Text & "のデータ変換が終了しました。", "情報", MessageBoxButtons.OK, MessageBoxIcon.Question)
+                        MessageBox.Show(rbnKBCS.Text & "のデータ変換が終了しました。", "情報", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Else
                         MessageBox.Show(rbnKBCS.Text & "のデータ変換が異常終了しました。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Exit Sub
@@ -285,6 +287,8 @@ Public Class frm_ChangeData
             ' Resets the wait cursor set in fncInputCheck. The Exit Sub paths inside the Try also
             ' pass through here.
             Cursor.Current = System.Windows.Forms.Cursors.Default
+            If Not odta_SelectAdapter Is Nothing Then odta_SelectAdapter.Close()
+            If Not m_DataConnection Is Nothing Then m_DataConnection.Close()
 
         End Try
     End Sub
@@ -403,16 +407,20 @@ Public Class frm_ChangeData
                     Next
 
                 End While
+                If NaiGai <> "" Then
+                    CISumCommentRow(objSW, CountKamoku, MeisaiRow, NaiGai)
+                End If
                 ' This closes the cim file before objSW is pointed at the cih file.
                 .Close()
             End With
 
 
             'cihファイル
-            FilePath = Replace(FilePath, "cim", "cih")
+            FilePath = IO.Path.Combine(IO.Path.GetDirectoryName(FilePath), Replace(IO.Path.GetFileName(FilePath), "cim", "cih"))
 
-            ' The cih path is the cim path with "cim" replaced by "cih". fncInputCheck requires
-            ' the file name to start with "cim_", so the two names always differ.
+            ' The cih path is the cim path with "cim" replaced by "cih" in the file name only.
+            ' fncInputCheck requires the file name to start with "cim_", so the two names always
+            ' differ.
             objSW = New System.IO.StreamWriter(FilePath, False, objEncoding)
 
             ' AllInfoRow closes the writer itself.
@@ -423,6 +431,9 @@ Public Class frm_ChangeData
             MsgBox(ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical)
             Return False
 
+        Finally
+            If Not objSW Is Nothing Then objSW.Close()
+            If Not odta_SelectAdapter Is Nothing Then odta_SelectAdapter.Close()
         End Try
     End Function
 
@@ -535,7 +546,9 @@ Public Class frm_ChangeData
                 ' After the last row, the open section subtotal, the last category total, the 種目
                 ' total and the project total are written in that order. This closes the nesting
                 ' started by the header rows.
-                SumCommentRow(objSW, CountKamoku, MeisaiRowNo, NaiGai)
+                If NaiGai <> "" Then
+                    SumCommentRow(objSW, CountKamoku, MeisaiRowNo, NaiGai)
+                End If
                 SumKamokuRow(objSW, CountKamoku, KeepKamoku)
                 SumSyumokuRow(objSW)
                 SumKoujiNameRow(objSW)
@@ -548,6 +561,9 @@ Public Class frm_ChangeData
             MsgBox(ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical)
             Return False
 
+        Finally
+            If Not objSW Is Nothing Then objSW.Close()
+            If Not odta_SelectAdapter Is Nothing Then odta_SelectAdapter.Close()
         End Try
     End Function
 
@@ -654,14 +670,16 @@ Public Class frm_ChangeData
 
                 End While
 
-                SumCommentRow(objSW, CountKamoku, MeisaiRow, NaiGai)
+                If NaiGai <> "" Then
+                    SumCommentRow(objSW, CountKamoku, MeisaiRow, NaiGai)
+                End If
                 ExSumKamokuRow(objSW, CountKamoku, KeepKamoku)
                 ExSumSyumokuRow(objSW)
                 ExSumKoujiNameRow(objSW)
                 .Close()
 
                 'cihファイル
-                FilePath = Replace(FilePath, "cim", "cih")
+                FilePath = IO.Path.Combine(IO.Path.GetDirectoryName(FilePath), Replace(IO.Path.GetFileName(FilePath), "cim", "cih"))
 
                 ' The With block captured the cim writer when it started, so the leading-dot calls
                 ' still refer to that closed writer. The cih writer is reached only through objSW,
@@ -678,7 +696,8 @@ Public Class frm_ChangeData
             Return False
 
         Finally
-
+            If Not objSW Is Nothing Then objSW.Close()
+            If Not odta_SelectAdapter Is Nothing Then odta_SelectAdapter.Close()
         End Try
     End Function
 
@@ -2203,7 +2222,7 @@ Public Class frm_ChangeData
             .Write(","c)
             .Write("")      '8
             .Write(","c)
-            .Write("P")     '9
+            .Write("T")     '9
             .Write(","c)
             .Write(Me.txtWorkName.Text & "計")   '10
             .Write(","c)
@@ -2447,7 +2466,7 @@ Public Class frm_ChangeData
     ''' BCS出力TBLへセット
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub InsertBcsTBL()
+    Private Function InsertBcsTBL() As Boolean
         ' Copies the checked sheet rows into the BCS table, one record per detail ID in column 0.
         ' Rows that share an ID must sit next to each other. Only the first row of a run inserts a
         ' record, and the rows after it only supply spec columns. If an ID shows up again after a
@@ -2849,12 +2868,13 @@ Public Class frm_ChangeData
 
         Catch ex As Exception
 
-            ' An error here only shows a message. btnOK_Click still goes on to export whatever
-            ' rows reached the table.
+            ' An error here shows a message and returns False, so btnOK_Click exports nothing.
             MsgBox(ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical)
+            Return False
 
         End Try
-    End Sub
+        Return True
+    End Function
 
 #End Region
 
