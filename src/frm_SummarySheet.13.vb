@@ -241,7 +241,7 @@ Partial Public Class frm_SummarySheet
                         ' unchanged. Only the ByRef start moves.
                         MaxRow = MaxRow + 1
                         Do Until MaxRow >= MaxRoomRow
-                            If spd_Lower_Sheet1.Cells(LowRowCount, 7).Value Like "*小計" = False Then
+                            If .Cell("H" & MaxRow).Value Like "*小計" = False Then
                                 If spd_Lower_Sheet1.Cells(LowRowCount, LowColCount).Value <> "" Then
                                     StartTotalKouku = MaxRow
                                     Exit Do

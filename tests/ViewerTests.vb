@@ -188,6 +188,7 @@ Public Class ViewerTests
             Assert.Equal({"A工区", "Z1", "本棟", "外部", "T1", "1F", "R1", "室1", "10"}, Enumerable.Range(0, 9).Select(Function(c) text(11, c)))
             Assert.Equal({"1F:小計", "SUBTOTAL(9,I12:I12)"}, {text(12, 7), text(12, 8)})
             Assert.Equal({"A工区:小計", "SUBTOTAL(9,I12:I37)"}, {text(37, 7), text(37, 8)})
+            Assert.Equal({"B工区:小計", "SUBTOTAL(9,I39:I60)"}, {text(60, 7), text(60, 8)})
         End Using
     End Sub
 
