@@ -71,7 +71,7 @@ Partial Public Class frm_SummarySheet
                                     ' Rounds half up to two decimals: 3.456 * 100 + 0.5 = 346.1,
                                     ' Int gives 346, and the result is 3.46. 3.451 gives 345.6,
                                     ' then 345, then 3.45.
-                                    .Pos(RoomMaxCol, MaxRow).Value = Int(Single.Parse(CStr(spd_Lower_Sheet1.Cells(RoomMaxRow, RoomMaxCol).Value)) * UnitPrice + 0.5) / UnitPrice
+                                    .Pos(RoomMaxCol, MaxRow).Value = Int(Double.Parse(CStr(spd_Lower_Sheet1.Cells(RoomMaxRow, RoomMaxCol).Value)) * UnitPrice + 0.5) / UnitPrice
                                     .Pos(RoomMaxCol, MaxRow).Attr.Box(xlBoxType.xlBoxAll, xlLineStyle.xlThin)
                                 Else
                                     .Pos(RoomMaxCol, MaxRow).Str = CText.gco_Ckara(spd_Lower_Sheet1.Cells(RoomMaxRow, RoomMaxCol).Value)
@@ -100,13 +100,13 @@ Partial Public Class frm_SummarySheet
                         While (LRowCount < spd_Lower_Sheet1.Rows.Count)
                             If (i < 9) Then
                                 If (IsNumeric(spd_Lower_Sheet1.Cells(LRowCount, i).Value)) Then
-                                    .Pos(CellCol, MaxRow).Value = Int(Single.Parse(CStr(spd_Lower_Sheet1.Cells(LRowCount, i).Value)) * UnitPrice + 0.5) / UnitPrice
+                                    .Pos(CellCol, MaxRow).Value = Int(Double.Parse(CStr(spd_Lower_Sheet1.Cells(LRowCount, i).Value)) * UnitPrice + 0.5) / UnitPrice
                                 Else
                                     .Pos(CellCol, MaxRow).Str = CText.gco_Ckara(spd_Lower_Sheet1.Cells(LRowCount, i).Value)
                                 End If
                                 ListRow = MaxRow
                             ElseIf (IsNumeric(spd_Lower_Sheet1.Cells(LRowCount, i).Value) AndAlso spd_Lower_Sheet1.Cells(LRowCount, 8).Value = "" AndAlso spd_Lower_Sheet1.Cells(LRowCount, 7).Value <> "合計") Then
-                                .Pos(CellCol, MaxRow).Value = Int(Single.Parse(CStr(spd_Lower_Sheet1.Cells(LRowCount, i).Value)) * UnitPrice + 0.5) / UnitPrice
+                                .Pos(CellCol, MaxRow).Value = Int(Double.Parse(CStr(spd_Lower_Sheet1.Cells(LRowCount, i).Value)) * UnitPrice + 0.5) / UnitPrice
                             ElseIf (spd_Lower_Sheet1.Cells(LRowCount, 8).Value <> "") Then
                                 ' ListRow holds the last row written from the heading columns (i <
                                 ' 9). It is passed on so the subtotal output knows where the list
@@ -179,7 +179,7 @@ Partial Public Class frm_SummarySheet
                             i = i + 1
                         End If
                         If IsNumeric(spd_Lower_Sheet1.Cells(LowRowCount, LowColCount + 9).Value) Then
-                            .Pos(CellCol, MaxRow).Value = Int(Single.Parse(CStr(spd_Lower_Sheet1.Cells(LowRowCount, LowColCount + 9).Value)) * UnitPrice + 0.5) / UnitPrice
+                            .Pos(CellCol, MaxRow).Value = Int(Double.Parse(CStr(spd_Lower_Sheet1.Cells(LowRowCount, LowColCount + 9).Value)) * UnitPrice + 0.5) / UnitPrice
                             .Pos(CellCol, MaxRow).Attr.LineRight = xlLineStyle.xlThin
                             .Pos(CellCol, MaxRow).Attr.LineBottom = xlLineStyle.xlThin
                         Else
@@ -232,9 +232,8 @@ Partial Public Class frm_SummarySheet
                 .Pos(4, MaxRow).Attr.LineBottom = xlLineStyle.xlThin
 
                 If IsNumeric((spd_Lower_Sheet1.Cells(LowRowCount, 5).Value)) Then
-                    ' IsNumeric accepts decimals, but Integer.Parse does not. Such a value ends in
-                    ' the Catch, and the cells after it in this row stay unwritten.
-                    .Pos(5, MaxRow).Value = Integer.Parse(CStr(spd_Lower_Sheet1.Cells(LowRowCount, 5).Value))
+                    ' IsNumeric accepts decimals, so the value is read as a Double.
+                    .Pos(5, MaxRow).Value = Double.Parse(CStr(spd_Lower_Sheet1.Cells(LowRowCount, 5).Value))
                     .Pos(5, MaxRow).Attr.LineRight = xlLineStyle.xlThin
                     .Pos(5, MaxRow).Attr.LineBottom = xlLineStyle.xlThin
                 Else
@@ -243,7 +242,7 @@ Partial Public Class frm_SummarySheet
                     .Pos(5, MaxRow).Attr.LineBottom = xlLineStyle.xlThin
                 End If
                 If IsNumeric((spd_Lower_Sheet1.Cells(LowRowCount, 6).Value)) Then
-                    .Pos(6, MaxRow).Value = Integer.Parse(CStr(spd_Lower_Sheet1.Cells(LowRowCount, 6).Value))
+                    .Pos(6, MaxRow).Value = Double.Parse(CStr(spd_Lower_Sheet1.Cells(LowRowCount, 6).Value))
                     .Pos(6, MaxRow).Attr.LineRight = xlLineStyle.xlThin
                     .Pos(6, MaxRow).Attr.LineBottom = xlLineStyle.xlThin
                 Else
@@ -482,9 +481,9 @@ Partial Public Class frm_SummarySheet
                         .Pos(CellCol, 26).Attr.LineBottom = xlLineStyle.xlThin
                         .Pos(CellCol, 26).Attr.LineRight = xlLineStyle.xlThin
                         .Pos(CellCol, 26).Attr.LineTop = xlLineStyle.xlMedium
-                        ' Single.Parse throws on a blank or non-numeric total. The Catch then
+                        ' Double.Parse throws on a blank or non-numeric total. The Catch then
                         ' shows the message, and the remaining columns are left unwritten.
-                        .Pos(CellCol, 27).Value = Int(Single.Parse(CStr(spd_Middle_Sheet1.Cells(1, RoomMaxCol).Value)) * UnitPrice + 0.5) / UnitPrice  '総合計金額(単)
+                        .Pos(CellCol, 27).Value = Int(Double.Parse(CStr(spd_Middle_Sheet1.Cells(1, RoomMaxCol).Value)) * UnitPrice + 0.5) / UnitPrice  '総合計金額(単)
 
                         .Pos(CellCol, 27).Attr.LineBottom = xlLineStyle.xlMedium
                         .Pos(CellCol, 27).Attr.LineRight = xlLineStyle.xlThin
@@ -533,9 +532,9 @@ Partial Public Class frm_SummarySheet
                     .Pos(CellCol, 26).Attr.LineBottom = xlLineStyle.xlThin
                     .Pos(CellCol, 26).Attr.LineRight = xlLineStyle.xlThin
                     .Pos(CellCol, 26).Attr.LineTop = xlLineStyle.xlMedium
-                    ' Single.Parse throws on a blank or non-numeric total. The Catch then shows
+                    ' Double.Parse throws on a blank or non-numeric total. The Catch then shows
                     ' the message, and the remaining columns are left unwritten.
-                    .Pos(CellCol, 27).Value = Int(Single.Parse(CStr(spd_Middle_Sheet1.Cells(1, RoomMaxCol).Value)) * UnitPrice + 0.5) / UnitPrice
+                    .Pos(CellCol, 27).Value = Int(Double.Parse(CStr(spd_Middle_Sheet1.Cells(1, RoomMaxCol).Value)) * UnitPrice + 0.5) / UnitPrice
                     .Pos(CellCol, 27).Attr.LineBottom = xlLineStyle.xlMedium
                     .Pos(CellCol, 27).Attr.LineRight = xlLineStyle.xlThin
                     RoomMaxCol = RoomMaxCol + 1

@@ -233,6 +233,33 @@ Public Class ViewerTests
     End Sub
 
     <Fact>
+    Public Sub PrintAtANodeKeepsADecimalRoomCodeAndASevenDigitQuantity()
+        Dim target = Path.Combine(Path.GetTempPath(), "集計表_" & Guid.NewGuid().ToString("N") & ".xls")
+        Main.Show()
+        ' Beside 室5 in B工区: 室9, coded 1.5, with 1234567 m2 of 床.
+        Ui.Click(Main.cmd_InputFileNameRefer, Ui.WriteCsv("a.csv", Lines().Concat({Ui.Line(New Dictionary(Of Integer, String) From {
+            {0, "M9"}, {3, "2"}, {4, "B工区"}, {6, "Z1"}, {8, "本棟"}, {9, "1"}, {11, "T2"}, {14, "1F"}, {22, "室9"}, {23, "1.5"}, {26, "1234567"}})})))
+        Ui.Click(Main.cmd_ChkData)
+        Assert.Empty(Ui.Click(Main.cmd_View))
+        Dim viewer = Application.OpenForms.OfType(Of frm_SummarySheet).Single()
+        Try
+            Dim root = viewer.tre_Tree.Nodes(0)
+            ClickNode(viewer, root)
+            root.Expand()
+            ClickNode(viewer, root.Nodes(1))
+            Assert.Equal({"集計表.xls を作成しました。"}, Ui.Click(viewer.btnPrint, target))
+        Finally
+            CloseAll(viewer)
+        End Try
+        Using stream = File.OpenRead(target)
+            Dim sheet = New NPOI.HSSF.UserModel.HSSFWorkbook(stream).GetSheetAt(0)
+            Dim text = Function(r As Integer, c As Integer) If(sheet.GetRow(r)?.GetCell(c) Is Nothing, "", sheet.GetRow(r).GetCell(c).ToString())
+            Assert.Equal({"2020 床", "1234687"}, {text(3, 8), text(9, 8)})
+            Assert.Equal({"B工区", "Z1", "本棟", "外部", "T2", "1F", "1.5", "室9", "1234567"}, Enumerable.Range(0, 9).Select(Function(c) text(11, c)))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub EndEmptiesTheTableAndBringsTheMainWindowBack()
         Dim viewer = OpenViewer()
         Try
