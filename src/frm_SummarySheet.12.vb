@@ -468,7 +468,7 @@ Partial Public Class frm_SummarySheet
                 ActSheetNo = 0
 
                 While (RoomMaxCol < spd_Upper_Sheet1.Columns.Count)
-                    If (spd_Lower_Sheet1.Cells(Ilen - 1, RoomMaxCol + 9).Value <> 0) Then
+                    If (spd_Lower_Sheet1.Cells(Ilen - 1, RoomMaxCol + 9).Value <> "0") Then
                         If CellCol > SheetMaxCol Then
                             ActSheetNo = ActSheetNo + 1
                             CellCol = 8
