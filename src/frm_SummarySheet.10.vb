@@ -294,8 +294,8 @@ Partial Public Class frm_SummarySheet
 
             '出力開始
             With XlsCreator1
-                ' The sheet index 0 set from tLpp is replaced by index 1 at the top of every loop
-                ' pass, so all rows go to the second worksheet.
+                ' The sheet index 0 set from tLpp is set again at the top of every loop pass, so
+                ' all rows go to the first worksheet, as in the other outputs.
                 tLpp = 0 'シート番号
 
                 'ヘッダーの開始行
@@ -317,7 +317,7 @@ Partial Public Class frm_SummarySheet
                 While tSyoukei < spd_Lower_Sheet1.Rows.Count
 
                     'シート位置
-                    .SheetNo = 1
+                    .SheetNo = tLpp
 
 
                     tRowCnt = 0
