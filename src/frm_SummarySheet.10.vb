@@ -152,8 +152,9 @@ Partial Public Class frm_SummarySheet
                 Exit Sub
             End If
 
-            ' The book is already saved at this point. OutPutData catches its own errors, so a
-            ' failure while writing data still leads to the save and to this message.
+            ' The book is already saved at this point. The output routines that OutPutData calls
+            ' catch their own errors, so a failure inside them still leads to the save and to
+            ' this message.
             Ret2 = MessageBox.Show("集計表.xls を作成しました。" & vbLf & vbCr & "作成した Excel ファイルを開きますか？", "完了メッセージ", _
             MessageBoxButtons.YesNo) '2008/03/05 統合Ver改修
             If Ret2 = DialogResult.Yes Then
@@ -191,7 +192,7 @@ Partial Public Class frm_SummarySheet
                 tCnt = 0
                 ' Tree levels 0 to 6 map to whole, section, zone, building, 内外, 種別 and 工区. A
                 ' deeper node writes nothing. With no node selected, reading Level throws, and the
-                ' message box below reports it.
+                ' error goes back to btnPrint_Click, which shows it and saves nothing.
                 Select Case tSelectNode.Level
                     Case 0                  '全体
                         OutPutAllData()
@@ -215,7 +216,7 @@ Partial Public Class frm_SummarySheet
             End With
 
         Catch ex As Exception
-            MsgBox(ex.Message, MsgBoxStyle.Critical)
+            Throw
         End Try
 
     End Sub
