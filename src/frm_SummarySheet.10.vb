@@ -152,8 +152,9 @@ Partial Public Class frm_SummarySheet
                 Exit Sub
             End If
 
-            ' The book is already saved at this point. OutPutData catches its own errors, so a
-            ' failure while writing data still leads to the save and to this message.
+            ' The book is already saved at this point. The output routines that OutPutData calls
+            ' catch their own errors, so a failure inside them still leads to the save and to
+            ' this message.
             Ret2 = MessageBox.Show("集計表.xls を作成しました。" & vbLf & vbCr & "作成した Excel ファイルを開きますか？", "完了メッセージ", _
             MessageBoxButtons.YesNo) '2008/03/05 統合Ver改修
             If Ret2 = DialogResult.Yes Then
@@ -191,7 +192,7 @@ Partial Public Class frm_SummarySheet
                 tCnt = 0
                 ' Tree levels 0 to 6 map to whole, section, zone, building, 内外, 種別 and 工区. A
                 ' deeper node writes nothing. With no node selected, reading Level throws, and the
-                ' message box below reports it.
+                ' error goes back to btnPrint_Click, which shows it and saves nothing.
                 Select Case tSelectNode.Level
                     Case 0                  '全体
                         OutPutAllData()
@@ -215,7 +216,7 @@ Partial Public Class frm_SummarySheet
             End With
 
         Catch ex As Exception
-            MsgBox(ex.Message, MsgBoxStyle.Critical)
+            Throw
         End Try
 
     End Sub
@@ -294,8 +295,8 @@ Partial Public Class frm_SummarySheet
 
             '出力開始
             With XlsCreator1
-                ' The sheet index 0 set from tLpp is replaced by index 1 at the top of every loop
-                ' pass, so all rows go to the second worksheet.
+                ' The sheet index 0 set from tLpp is set again at the top of every loop pass, so
+                ' all rows go to the first worksheet, as in the other outputs.
                 tLpp = 0 'シート番号
 
                 'ヘッダーの開始行
@@ -317,7 +318,7 @@ Partial Public Class frm_SummarySheet
                 While tSyoukei < spd_Lower_Sheet1.Rows.Count
 
                     'シート位置
-                    .SheetNo = 1
+                    .SheetNo = tLpp
 
 
                     tRowCnt = 0
