@@ -199,6 +199,7 @@ Public Class frm_SekisanTool
         Try
             mobj_frm_ChangeData = New frm_ChangeData
             mobj_frm_ChangeData.ShowDialog()
+            mobj_frm_ChangeData.Dispose()
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly)
         End Try
