@@ -116,13 +116,15 @@ Partial Public Class frm_SummarySheet
                         Case 4
 
                             ' The node shows a label, but the table stores a code: 外部 gives "1",
-                            ' 内部 gives "2", and anything else, including "その他" and "内外なし", gives
-                            ' "9". This must mirror the code-to-label mapping used when the 内外
-                            ' nodes are built.
+                            ' 内部 gives "2", "内外なし" gives the empty (NULL) code, and anything else,
+                            ' including "その他", gives "9". This must mirror the code-to-label mapping
+                            ' used when the 内外 nodes are built.
                             If tre_Tree.SelectedNode.Text = "外部" Then
                                 WORK_3 = "1"
                             ElseIf tre_Tree.SelectedNode.Text = "内部" Then
                                 WORK_3 = "2"
+                            ElseIf tre_Tree.SelectedNode.Text = "内外なし" Then
+                                WORK_3 = ""
                             Else
                                 WORK_3 = "9"
                             End If
@@ -135,7 +137,7 @@ Partial Public Class frm_SummarySheet
                             .Append(" WHERE 工区区分 = '" & Replace(CText.gco_Ckara(tre_Tree.SelectedNode.Parent.Parent.Parent.Text), "'", "''") & "' ")
                             .Append(" AND ゾーン区分 = '" & Replace(CText.gco_Ckara(tre_Tree.SelectedNode.Parent.Parent.Text), "'", "''") & "' ")
                             .Append(" AND 棟区分 = '" & Replace(CText.gco_Ckara(tre_Tree.SelectedNode.Parent.Text), "'", "''") & "' ")
-                            .Append(" AND 内部外部区分コード = '" & WORK_3 & "' ")
+                            .Append(" AND iif(内部外部区分コード IS NULL, '', 内部外部区分コード) = '" & WORK_3 & "' ")
 
 
                             .Append(" AND 躯体仕上コード =  '" & Gcsw_Skbn & "'")
@@ -149,6 +151,8 @@ Partial Public Class frm_SummarySheet
                                 WORK_3 = "1"
                             ElseIf tre_Tree.SelectedNode.Parent.Text = "内部" Then
                                 WORK_3 = "2"
+                            ElseIf tre_Tree.SelectedNode.Parent.Text = "内外なし" Then
+                                WORK_3 = ""
                             Else
                                 WORK_3 = "9"
                             End If
@@ -164,7 +168,7 @@ Partial Public Class frm_SummarySheet
                             .Append(" WHERE 工区区分 = '" & Replace(CText.gco_Ckara(tre_Tree.SelectedNode.Parent.Parent.Parent.Parent.Text), "'", "''") & "' ")
                             .Append(" AND ゾーン区分 = '" & Replace(CText.gco_Ckara(tre_Tree.SelectedNode.Parent.Parent.Parent.Text), "'", "''") & "' ")
                             .Append(" AND 棟区分 = '" & Replace(CText.gco_Ckara(tre_Tree.SelectedNode.Parent.Parent.Text), "'", "''") & "' ")
-                            .Append(" AND 内部外部区分コード = '" & WORK_3 & "' ")
+                            .Append(" AND iif(内部外部区分コード IS NULL, '', 内部外部区分コード) = '" & WORK_3 & "' ")
 
                             .Append(" AND タイプ区分 = '" & Replace(CText.gco_Ckara(tre_Tree.SelectedNode.Text), "'", "''") & "' ")
 
@@ -309,14 +313,18 @@ FALSE_PASS:                '複数工区戻る
 
                         End Select
 
-                        tnode_SelectTreeNode.Nodes.Item(tnode_SelectTreeNode.Nodes.Count - 1).Text = tnode_SelectTreeNode.Nodes.Item(tnode_SelectTreeNode.Nodes.Count - 1).Text
+                        ' Only a "なし" node just added has no placeholder yet; with none added the
+                        ' last child, if any, already has its own.
+                        If tnode_SelectTreeNode.Nodes.Count > 0 AndAlso tnode_SelectTreeNode.LastNode.Nodes.Count = 0 Then
+                            tnode_SelectTreeNode.Nodes.Item(tnode_SelectTreeNode.Nodes.Count - 1).Text = tnode_SelectTreeNode.Nodes.Item(tnode_SelectTreeNode.Nodes.Count - 1).Text
 
-                        ' The placeholder lets the node just added be expanded like its siblings.
-                        If tnode_SelectTreeNode.Level < 5 Then
+                            ' The placeholder lets the node just added be expanded like its siblings.
+                            If tnode_SelectTreeNode.Level < 5 Then
 
-                            Dim WORK_CLONE As TreeNode = tnode_AddTreeNode.Clone
-                            tnode_SelectTreeNode.Nodes.Item(tnode_SelectTreeNode.Nodes.Count - 1).Nodes.Add(WORK_CLONE)
+                                Dim WORK_CLONE As TreeNode = tnode_AddTreeNode.Clone
+                                tnode_SelectTreeNode.Nodes.Item(tnode_SelectTreeNode.Nodes.Count - 1).Nodes.Add(WORK_CLONE)
 
+                            End If
                         End If
                     End If
 True_PASS:

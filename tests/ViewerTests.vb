@@ -29,12 +29,13 @@ Public Class ViewerTests
         End Get
     End Property
 
-    ''' <summary>Loads Lines() and one 躯体 line in A工区, checks them and presses ビューワ.</summary>
-    Friend Shared Function OpenViewer(Optional ByVal kutaiNaigai As String = "9") As frm_SummarySheet
+    ''' <summary>Loads Lines(), one 躯体 line in A工区 and the extra lines, checks them and presses ビューワ.</summary>
+    Friend Shared Function OpenViewer(Optional ByVal kutaiNaigai As String = "9", Optional ByVal extra As IEnumerable(Of String) = Nothing) As frm_SummarySheet
         Main.Show()
         Dim all = Lines()
         all.Add(Ui.Line(New Dictionary(Of Integer, String) From {{0, "K1"}, {4, "A工区"}, {6, "Z1"}, {8, "本棟"}, {9, kutaiNaigai}, {11, "T1"},
                         {14, "1F"}, {15, "1"}, {16, ""}, {18, "S01"}, {20, "スラブ"}, {21, "100"}, {22, "室1"}, {23, "R1"}, {24, "1"}}))
+        If extra IsNot Nothing Then all.AddRange(extra)
         Ui.Click(Main.cmd_InputFileNameRefer, Ui.WriteCsv("a.csv", all))
         Ui.Click(Main.cmd_ChkData)
         Assert.Empty(Ui.Click(Main.cmd_View))
@@ -100,6 +101,7 @@ Public Class ViewerTests
             Dim root = viewer.tre_Tree.Nodes(0)
             ClickNode(viewer, root)
             Assert.Equal({"A工区", "B工区"}, root.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+            Assert.All(root.Nodes.Cast(Of TreeNode), Sub(n) Assert.Equal(1, n.Nodes.Count))
             Dim allTotal = viewer.spd_Middle_Sheet1.Cells(1, 0).Text
             root.Expand()
             ClickNode(viewer, root.Nodes(1))
@@ -117,6 +119,35 @@ Public Class ViewerTests
             Assert.Equal({"A工区/室2"}, VisibleRows(viewer).Where(Function(r) Not r.StartsWith("/")))
             ClickNode(viewer, root)
             Assert.Equal(allTotal, viewer.spd_Middle_Sheet1.Cells(1, 0).Text)
+        Finally
+            CloseAll(viewer)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub EmptyCodeNodesListTheirOwnRows()
+        ' 躯体 lines in A工区/Z1: K1 with no 内外, one with 内外 9 and type T9, one with no 棟.
+        Dim kutai = Function(id As String, tou As String, naigai As String, type As String) Ui.Line(New Dictionary(Of Integer, String) From {
+            {0, id}, {4, "A工区"}, {6, "Z1"}, {8, tou}, {9, naigai}, {11, type}, {14, "1F"}, {15, "1"}, {16, ""}, {18, "S01"}, {20, "スラブ"}, {21, "100"}})
+        Dim viewer = OpenViewer("", {kutai("K2", "本棟", "9", "T9"), kutai("K3", "", "9", "T1")})
+        Try
+            viewer.cmb_Skbn.SelectedItem = "躯体"
+            Dim open = Function(node As TreeNode) As List(Of String)
+                           Dim messages = Ui.Run(Sub() ClickNode(viewer, node), {}, Nothing)
+                           node.Expand()
+                           Return messages
+                       End Function
+            Dim root = viewer.tre_Tree.Nodes(0)
+            open(root)
+            open(root.Nodes(0))
+            Dim zone = root.Nodes(0).Nodes(0)
+            open(zone)
+            Assert.Equal({"本棟", "棟なし"}, zone.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+            Assert.Empty(open(zone.Nodes(1)))
+            open(zone.Nodes(0))
+            Dim naigai = zone.Nodes(0).Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "内外なし")
+            open(naigai)
+            Assert.Equal({"T1"}, naigai.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
         Finally
             CloseAll(viewer)
         End Try
