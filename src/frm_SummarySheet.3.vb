@@ -351,7 +351,7 @@ Partial Public Class frm_SummarySheet
         Dim intColNo As Integer = 9         '20110525 C3配置変更
         Dim strMsg As String
         Dim intRowNo As Integer = 0
-        Dim fltValue As Single = 0
+        Dim fltValue As Double = 0
         Dim strHyojiValue As String = ""
         ' This is the rounding scale: 100 keeps two decimal places.
         Dim intTotal As Integer = 100
@@ -370,10 +370,10 @@ Partial Public Class frm_SummarySheet
                                     And .Cells(intRowNo, 7).Value Like "*小計" = False _
                                     And .Cells(intRowNo, 7).Value <> "合計" Then
                             strHyojiValue = .Cells(intRowNo, intColNo).Value    '20110423 行クリックして総合計行を出して　その後行が変わると0円になってしまう
-                            ' Single.Parse throws on text it cannot read as a number. The Catch
+                            ' Double.Parse throws on text it cannot read as a number. The Catch
                             ' then shows the message, and this column and all later ones keep
                             ' their old totals and visibility.
-                            fltValue = fltValue + Single.Parse(CText.gco_CDecZero(strHyojiValue))
+                            fltValue = fltValue + Double.Parse(CText.gco_CDecZero(strHyojiValue))
 
                         End If
                     Next
@@ -394,8 +394,7 @@ Partial Public Class frm_SummarySheet
                     Else
                         ' Rounds half up to two decimals, for example 12.345 becomes Int(1234.5 +
                         ' 0.5) / 100 = 12.35. Int floors, so negatives round toward zero on a
-                        ' half: -1.235 becomes -1.23. Single holds about seven significant digits,
-                        ' so large sums lose cents.
+                        ' half: -1.235 becomes -1.23.
                         fltValue = Int(fltValue * intTotal + 0.5) / intTotal
                         ' "F" with no precision uses the current culture's number decimal digits.
                         .Cells(intRowNo - 1, intColNo).Value = CDbl(CText.gco_NULL(fltValue)).ToString("F")

@@ -300,6 +300,7 @@ Partial Public Class frm_SummarySheet
                     Com.Parameters.AddWithValue("@合成名称コード", SyukeiBui(0).ToString)
 
                     'SQL実行
+                    If IsNothing(Data) = False Then Data.Close()
                     Data = Com.ExecuteReader()
 
                     Dim SyukeiRow As Integer = 6
@@ -324,8 +325,12 @@ Partial Public Class frm_SummarySheet
                             End Select
 
 
-                            '補助明細コードが”00”なら品名規格を表示
-                            If CText.gco_Ckara(Data("補助明細コード")) = "00" Then
+                            ' Rows 6-25 hold ten items and row 26 keeps the inside/outside code, so
+                            ' an eleventh item and the specs after it are left out.
+                            If CText.gco_Ckara(Data("補助明細コード")) = "00" AndAlso SyukeiRow >= 26 Then
+                                SyukeiRow = SyukeiRow + 2
+                                '補助明細コードが”00”なら品名規格を表示
+                            ElseIf CText.gco_Ckara(Data("補助明細コード")) = "00" Then
                                 .Cells(SyukeiRow, i).Value = CText.gco_Ckara(Data("品名・名称"))
 
                                 ' The sticky note repeats the text so it can be read in full where
@@ -341,12 +346,10 @@ Partial Public Class frm_SummarySheet
                                 .Cells(SyukeiRow + 1, i).HorizontalAlignment = FarPoint.Win.Spread.CellHorizontalAlignment.Left
                                 .Cells(SyukeiRow + 1, i).VerticalAlignment = FarPoint.Win.Spread.CellVerticalAlignment.Center
                                 ' Each item takes a name row and a spec row, starting at row 6.
-                                ' Items fill 6-7, 8-9 and so on, so ten items reach row 25, and an
-                                ' eleventh would write into row 26, where the inside/outside code
-                                ' is kept.
+                                ' Items fill 6-7, 8-9 and so on, so ten items reach row 25.
                                 SyukeiRow = SyukeiRow + 2
                                 '規格が空白でない場合
-                            ElseIf CText.gco_Ckara(Data("規格・仕様・摘要")) <> "" Then
+                            ElseIf CText.gco_Ckara(Data("規格・仕様・摘要")) <> "" AndAlso SyukeiRow <= 26 Then
                                 ' A row with any other detail code adds its spec to the spec cell
                                 ' of the last item, one row above SyukeiRow. This relies on a "00"
                                 ' row sorting first; before any item, SyukeiRow - 1 is row 5, the
@@ -558,23 +561,23 @@ Partial Public Class frm_SummarySheet
                     Com.Parameters.AddWithValue("@合成名称コード", SyukeiBui(0))
 
                     'SQL実行
+                    If IsNothing(Data) = False Then Data.Close()
                     Data = Com.ExecuteReader()
 
                     Dim checksuuryounn As Single = 0
                     Dim u As Integer = 0
-                    Dim goukei As Single = 0
+                    Dim goukei As Double = 0
                     Do Until Data.Read = False
 
-                        ' Single.Parse uses the current culture. A value it cannot parse throws,
+                        ' Double.Parse uses the current culture. A value it cannot parse throws,
                         ' and the catch ends the whole pass, leaving later columns unfilled.
-                        goukei = goukei + Single.Parse(CText.gco_Ckara(Data("積算数量")))
+                        goukei = goukei + Double.Parse(CText.gco_Ckara(Data("積算数量")))
 
                     Loop
 
                     ' Rounds the total to two decimals because SuuryouKeta is 100. Int floors, so
                     ' halves go upward: 3.456 gives Int(346.1) = 346, then 3.46, and -0.125 gives
-                    ' Int(-12) = -12, then -0.12. The sum is a Single, so only about seven
-                    ' significant digits are kept.
+                    ' Int(-12) = -12, then -0.12.
                     goukei = (Int(goukei * SuuryouKeta + 0.5) / SuuryouKeta)
 
                     'スプレットの１レコード分ループ

@@ -88,11 +88,11 @@ Partial Public Class frm_SummarySheet
             .Append(" Val(工区表示順コード) ")
             .Append(",Val(ゾーン表示順コード) ")
             .Append(",Val(棟表示順コード) ")
-            ' 内外 and 階 sort by their own codes because the query has no separate display-order
-            ' column for them.
+            ' 内外 sorts by its own code because the query has no separate display-order column
+            ' for it.
             .Append(",Val(内部外部区分コード) ")
             .Append(",Val(タイプ表示順コード) ")
-            .Append(",Val(階区分) ")
+            .Append(",Val(階表示順コード) ")
             .Append(",Val(部屋表示順コード) ")
             End With
 

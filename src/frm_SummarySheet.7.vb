@@ -15,8 +15,8 @@ Partial Public Class frm_SummarySheet
         Dim sb As New System.Text.StringBuilder
         Dim i As Integer = 0
         Dim x As Integer = 0
-        Dim auxAdd As Single = 0
-        Dim resultAdd As Single = 0
+        Dim auxAdd As Double = 0
+        Dim resultAdd As Double = 0
         Dim NaigaiHantei As String = ""
         Dim DispNaigai As String = ""
         Dim subRow As Integer = 0
@@ -85,6 +85,7 @@ Partial Public Class frm_SummarySheet
                     ' OLE DB binds "?" placeholders by position, so the parameter name is not
                     ' used and the order of Add calls is what counts.
                     cmd.Parameters.AddWithValue("@GasseiCode", strName(0))
+                    If Not IsNothing(drReader) Then drReader.Close()
                     drReader = cmd.ExecuteReader
 
                     With spd_Lower_Sheet1
@@ -121,10 +122,10 @@ Partial Public Class frm_SummarySheet
                                 .Cells(subRow, 8).Value = "内外" OrElse _
                                 .Cells(subRow, 8).Value = "タイプ" OrElse _
                                 .Cells(subRow, 8).Value = "階" Then
-                                    ' Single.Parse uses the current culture. Non-numeric text
+                                    ' Double.Parse uses the current culture. Non-numeric text
                                     ' throws and ends the whole run through the Catch.
                                     If .Cells(subRow, x + 9).Value <> "" Then
-                                        resultAdd = resultAdd + Single.Parse(.Cells(subRow, x + 9).Value)
+                                        resultAdd = resultAdd + Double.Parse(.Cells(subRow, x + 9).Value)
                                         ' Rounds half up to two decimals, e.g. 12.345 × 100 +
                                         ' 0.5 = 1235, so 12.35. For negatives, Int floors, so
                                         ' -2.345 gives -2.34.
@@ -164,10 +165,11 @@ Partial Public Class frm_SummarySheet
                                     .Cells(subRow, 7).Value = CText.gco_Ckara(drReader("部屋名(部屋略称)")) Then
                                         ' An empty or non-numeric quantity throws here.
                                         ' Columns filled before this one stay as they are.
-                                        resultAdd = Single.Parse(CText.gco_Ckara(drReader("積算数量")))
+                                        resultAdd = Double.Parse(CText.gco_Ckara(drReader("積算数量")))
                                         resultAdd = Int(resultAdd * iHanni + 0.5) / iHanni
 
-                                        .Cells(subRow, x + 9).Value = CDbl(resultAdd).ToString("F")
+                                        ' Records of one room that differ in quantity add up in its cell.
+                                        .Cells(subRow, x + 9).Value = CDbl(resultAdd + CText.gco_CDecZero(.Cells(subRow, x + 9).Value)).ToString("F")
                                         .Cells(subRow, x + 9).HorizontalAlignment = FarPoint.Win.Spread.CellHorizontalAlignment.Right
                                         .Cells(subRow, x + 9).VerticalAlignment = FarPoint.Win.Spread.CellVerticalAlignment.Center
                                     End If
@@ -184,16 +186,15 @@ Partial Public Class frm_SummarySheet
                         While gassei < spd_Lower_Sheet1.Rows.Count
                             If .Cells(gassei, 8).Value = "工区" OrElse .Cells(gassei, 8).Value = "ゾーン" OrElse .Cells(gassei, 8).Value = "棟" OrElse .Cells(gassei, 8).Value = "内外" OrElse .Cells(gassei, 8).Value = "タイプ" OrElse .Cells(gassei, 8).Value = "階" Then
                                 value = .Cells(gassei, x + 9).Value
-                                auxAdd += Single.Parse(CText.gco_CDecZero(value))
+                                auxAdd += Double.Parse(CText.gco_CDecZero(value))
                             End If
                             gassei += 1
                         End While
                         auxAdd = Int(auxAdd * iHanni + 0.5) / iHanni
-                        ' The row scan leaves subRow at RowCount, so when at least one record
-                        ' was read the total goes to the last row.
-                        .Cells(subRow - 1, x + 9).Value = CDbl(auxAdd).ToString("F")
-                        .Cells(subRow - 1, x + 9).HorizontalAlignment = FarPoint.Win.Spread.CellHorizontalAlignment.Right
-                        .Cells(subRow - 1, x + 9).VerticalAlignment = FarPoint.Win.Spread.CellVerticalAlignment.Center
+                        ' The total goes to the last row, also when no record was read.
+                        .Cells(.RowCount - 1, x + 9).Value = CDbl(auxAdd).ToString("F")
+                        .Cells(.RowCount - 1, x + 9).HorizontalAlignment = FarPoint.Win.Spread.CellHorizontalAlignment.Right
+                        .Cells(.RowCount - 1, x + 9).VerticalAlignment = FarPoint.Win.Spread.CellVerticalAlignment.Center
                     End With
                     ' Only auxAdd is reset per column. resultAdd keeps whatever the previous
                     ' column left in it.
@@ -230,12 +231,12 @@ Partial Public Class frm_SummarySheet
     Private Function fco_SyoukeiSpread() As Boolean
         Dim x As Integer = 0
         Dim i As Integer = 0
-        Dim result As Single = 0
-        Dim aux As Single = 0
-        Dim resultTou As Single = 0
-        Dim resultNaigai As Single = 0
-        Dim resultType As Single = 0
-        Dim resultKai As Single = 0
+        Dim result As Double = 0
+        Dim aux As Double = 0
+        Dim resultTou As Double = 0
+        Dim resultNaigai As Double = 0
+        Dim resultType As Double = 0
+        Dim resultKai As Double = 0
         Dim iHanni As Integer = 100 '入力範囲調査(小数点以下桁数)
 
         Try
@@ -253,12 +254,12 @@ Partial Public Class frm_SummarySheet
                         ' A level-labelled row never adds to the sums, so a subtotal is never
                         ' counted into another subtotal here.
                         If .Cells(i, x + 9).Value <> "" AndAlso .Cells(i, 8).Value = "" Then
-                            result = result + Single.Parse(CText.gco_CDecZero(.Cells(i, x + 9).Value))
-                            aux = aux + Single.Parse(CText.gco_CDecZero(.Cells(i, x + 9).Value))
-                            resultTou = resultTou + Single.Parse(CText.gco_CDecZero(.Cells(i, x + 9).Value))
-                            resultNaigai = resultNaigai + Single.Parse(CText.gco_CDecZero(.Cells(i, x + 9).Value))
-                            resultType = resultType + Single.Parse(CText.gco_CDecZero(.Cells(i, x + 9).Value))
-                            resultKai = resultKai + Single.Parse(CText.gco_CDecZero(.Cells(i, x + 9).Value))
+                            result = result + Double.Parse(CText.gco_CDecZero(.Cells(i, x + 9).Value))
+                            aux = aux + Double.Parse(CText.gco_CDecZero(.Cells(i, x + 9).Value))
+                            resultTou = resultTou + Double.Parse(CText.gco_CDecZero(.Cells(i, x + 9).Value))
+                            resultNaigai = resultNaigai + Double.Parse(CText.gco_CDecZero(.Cells(i, x + 9).Value))
+                            resultType = resultType + Double.Parse(CText.gco_CDecZero(.Cells(i, x + 9).Value))
+                            resultKai = resultKai + Double.Parse(CText.gco_CDecZero(.Cells(i, x + 9).Value))
                         End If
                         If .Cells(i, 8).Value = "階" Then
                             resultKai = Int(resultKai * iHanni + 0.5) / iHanni

@@ -245,7 +245,7 @@ Partial Public Class frm_SummarySheet
                     Case MaSikiri
                         If CText.gco_Ckara(d_Reader("内部外部区分コード")) = "1" Then
                             If CText.gco_Ckara(d_Reader("躯体仕上コード")) <> 9 Then
-                                Me.cmb_SiKbn.Items.Add("間仕切外部)")
+                                Me.cmb_SiKbn.Items.Add("間仕切(外部)")
                             Else
                                 Me.cmb_Sonota.Items.Add("間仕切(外部)")
                             End If

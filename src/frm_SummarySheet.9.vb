@@ -66,7 +66,7 @@ Partial Public Class frm_SummarySheet
                             If .Cells(0, intCol).Value <> "1" Then
                                 .Columns(intCol).Visible = False
                                 spd_Middle_Sheet1.Columns(intCol).Visible = False
-                                spd_Lower_Sheet1.Columns(intCol + 8).Visible = False
+                                spd_Lower_Sheet1.Columns(intCol + 9).Visible = False
                             End If
                             intCol += 1
                         Loop
@@ -77,7 +77,7 @@ Partial Public Class frm_SummarySheet
                             If .Cells(1, intCol).Value <> "1" Then
                                 .Columns(intCol).Visible = False
                                 spd_Middle_Sheet1.Columns(intCol).Visible = False
-                                spd_Lower_Sheet1.Columns(intCol + 8).Visible = False
+                                spd_Lower_Sheet1.Columns(intCol + 9).Visible = False
                             End If
                             intCol += 1
                         Loop
@@ -87,7 +87,7 @@ Partial Public Class frm_SummarySheet
                             If .Cells(2, intCol).Value <> "1" Then
                                 .Columns(intCol).Visible = False
                                 spd_Middle_Sheet1.Columns(intCol).Visible = False
-                                spd_Lower_Sheet1.Columns(intCol + 8).Visible = False
+                                spd_Lower_Sheet1.Columns(intCol + 9).Visible = False
                             End If
                             intCol += 1
                         Loop

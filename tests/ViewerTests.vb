@@ -154,6 +154,33 @@ Public Class ViewerTests
     End Sub
 
     <Fact>
+    Public Sub GridsKeepFloorOrderQuantitiesAndItems()
+        ' Room 室RF on floor RF (display order 3) has two G01 records; composite G09 (間仕切, 外部) has eleven items.
+        Dim line = Function(changes As Dictionary(Of Integer, String)) Ui.Line(changes)
+        Dim extra As New List(Of String)
+        For Each qty In {"99999.9", "76543.2"}
+            extra.Add(line(New Dictionary(Of Integer, String) From {{0, "F" & qty}, {9, "1"}, {13, "3"}, {14, "RF"}, {22, "室RF"}, {23, "RRF"}, {24, "9"}, {26, qty}}))
+        Next
+        For k = 1 To 11
+            extra.Add(line(New Dictionary(Of Integer, String) From {{0, "P" & k}, {9, "1"}, {16, "2090"}, {18, "G09"}, {20, "間仕切"}, {27, CStr(k)}, {33, "品" & k}}))
+        Next
+        Dim viewer = OpenViewer(, extra)
+        Try
+            Dim rows = VisibleRows(viewer)
+            Assert.True(rows.IndexOf("A工区/室RF") > rows.IndexOf("A工区/室1"))
+            Dim col = Enumerable.Range(0, viewer.spd_Upper_Sheet1.ColumnCount).First(Function(c) CStr(viewer.spd_Upper_Sheet1.Cells(5, c).Value) = "G01 床仕上")
+            With viewer.spd_Lower_Sheet1
+                Assert.Equal("176543.10", .Cells(Enumerable.Range(0, .RowCount).First(Function(r) .Cells(r, 7).Text = "室RF"), col + 9).Text)
+            End With
+            Assert.Equal("176703.10", viewer.spd_Middle_Sheet1.Cells(1, col).Text)
+            viewer.cmb_SiKbn.SelectedItem = "間仕切(外部)"
+            Assert.Equal("2090 間仕切", viewer.spd_Upper_Sheet1.Cells(3, viewer.spd_Upper.GetViewportLeftColumn(0)).Value)
+        Finally
+            CloseAll(viewer)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub KutaiSiageChoiceHidesTheOtherColumnsAndKubunJumps()
         Dim viewer = OpenViewer()
         Try
