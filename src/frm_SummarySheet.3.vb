@@ -397,10 +397,11 @@ Partial Public Class frm_SummarySheet
                         ' half: -1.235 becomes -1.23.
                         fltValue = Int(fltValue * intTotal + 0.5) / intTotal
                         ' "F" with no precision uses the current culture's number decimal digits.
-                        .Cells(intRowNo - 1, intColNo).Value = CDbl(CText.gco_NULL(fltValue)).ToString("F")
+                        ' A sum that rounds to zero, such as 0.1 + 0.2 - 0.3, shows 0.00.
+                        .Cells(intRowNo - 1, intColNo).Value = CDbl(CText.gco_CDecZero(fltValue)).ToString("F")
                         ' Row 1 of the middle sheet shows the total. For a zero column it keeps
                         ' its previous value, but that column is hidden.
-                        spd_Middle_Sheet1.Cells(1, intColNo - 9).Value = CDbl(CText.gco_NULL(fltValue)).ToString("F")
+                        spd_Middle_Sheet1.Cells(1, intColNo - 9).Value = CDbl(CText.gco_CDecZero(fltValue)).ToString("F")
                     End If
                 Next
 

@@ -155,7 +155,8 @@ Public Class ViewerTests
 
     <Fact>
     Public Sub GridsKeepFloorOrderQuantitiesAndItems()
-        ' Room 室RF on floor RF (display order 3) has two G01 records; composite G09 (間仕切, 外部) has eleven items.
+        ' Room 室RF on floor RF (display order 3) has two G01 records; composite G09 (間仕切, 外部) has eleven items;
+        ' G05 (壁) has 0.1, 0.2 and -0.3, which add up to zero.
         Dim line = Function(changes As Dictionary(Of Integer, String)) Ui.Line(changes)
         Dim extra As New List(Of String)
         For Each qty In {"99999.9", "76543.2"}
@@ -163,6 +164,9 @@ Public Class ViewerTests
         Next
         For k = 1 To 11
             extra.Add(line(New Dictionary(Of Integer, String) From {{0, "P" & k}, {9, "1"}, {16, "2090"}, {18, "G09"}, {20, "間仕切"}, {27, CStr(k)}, {33, "品" & k}}))
+        Next
+        For Each qty In {"0.1", "0.2", "-0.3"}
+            extra.Add(line(New Dictionary(Of Integer, String) From {{0, "W" & qty}, {16, "2040"}, {18, "G05"}, {20, "壁"}, {22, "室W" & qty}, {23, "RW" & qty}, {26, qty}}))
         Next
         Dim viewer = OpenViewer(, extra)
         Try
