@@ -297,13 +297,9 @@ Public Class ViewerTests
     <Fact>
     Public Sub PrintAtANodeKeepsADecimalRoomCodeAndASevenDigitQuantity()
         Dim target = Path.Combine(Path.GetTempPath(), "集計表_" & Guid.NewGuid().ToString("N") & ".xls")
-        Main.Show()
         ' Beside 室5 in B工区: 室9, coded 1.5, with 1234567 m2 of 床.
-        Ui.Click(Main.cmd_InputFileNameRefer, Ui.WriteCsv("a.csv", Lines().Concat({Ui.Line(New Dictionary(Of Integer, String) From {
-            {0, "M9"}, {3, "2"}, {4, "B工区"}, {6, "Z1"}, {8, "本棟"}, {9, "1"}, {11, "T2"}, {14, "1F"}, {22, "室9"}, {23, "1.5"}, {26, "1234567"}})})))
-        Ui.Click(Main.cmd_ChkData)
-        Assert.Empty(Ui.Click(Main.cmd_View))
-        Dim viewer = Application.OpenForms.OfType(Of frm_SummarySheet).Single()
+        Dim viewer = OpenViewer(, {Ui.Line(New Dictionary(Of Integer, String) From {
+            {0, "M9"}, {3, "2"}, {4, "B工区"}, {6, "Z1"}, {8, "本棟"}, {9, "1"}, {11, "T2"}, {14, "1F"}, {22, "室9"}, {23, "1.5"}, {26, "1234567"}})})
         Try
             Dim root = viewer.tre_Tree.Nodes(0)
             ClickNode(viewer, root)
