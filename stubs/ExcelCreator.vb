@@ -2,7 +2,7 @@
 ' A replacement for the commercial ExcelCreator .xls component (namespace ExcelCreator, class
 ' XlsCreator), which cannot be had. It hands the work on to NPOI: a book is an HSSFWorkbook read
 ' from a template and written back as a real .xls (BIFF8) file. It holds only the members the
-' program's forms call (frm_SekisanTool.btnErrorExl_Click and frm_SummarySheet.10.vb ... .14.vb),
+' program's forms call (frm_SekisanTool.btnErrorExl_Click and the frm_SummarySheet.Print*.vb files),
 ' with the meanings those callers give them.
 '
 ' Numbers the callers pass, and what they are taken to mean here:
