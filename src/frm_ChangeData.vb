@@ -91,8 +91,8 @@ Public Class frm_ChangeData
             Dim enmFileType As CDef.gcenm_FileType
 
             Dim strReadFileName As String = Me.txtOutPut.Text
-            Dim strFilter As String = ""
-            Dim dge_Reset As Windows.Forms.DialogResult
+            Dim strPathName As String = ""
+            Dim dge_Result As Windows.Forms.DialogResult
 
             ' CI-NET output is a text file; both other formats use the CSV file type.
             If Me.rbnCT_NET.Checked Then
@@ -105,9 +105,9 @@ Public Class frm_ChangeData
 
             End If
 
-            dge_Reset = CFile.gco_SaveFileDlg(strDir, enmFileType, strReadFileName, False, strFilter, Nothing, False)
+            dge_Result = CFile.gco_SaveFileDlg(strDir, enmFileType, strReadFileName, False, strPathName, Nothing, False)
 
-            If dge_Reset = Windows.Forms.DialogResult.OK Then
+            If dge_Result = Windows.Forms.DialogResult.OK Then
                 Me.txtOutPut.Text = strReadFileName
             End If
 
@@ -189,7 +189,7 @@ Public Class frm_ChangeData
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Dim strSQL As System.Text.StringBuilder
         Dim ocmd_SelectCommand As System.Data.OleDb.OleDbCommand = Nothing
-        Dim odta_SelectAdapter As System.Data.OleDb.OleDbDataReader = Nothing
+        Dim odr_DataReader As System.Data.OleDb.OleDbDataReader = Nothing
         Dim istr_OrderByString As String = ""
         Dim strfilecname As String
 
@@ -244,7 +244,7 @@ Public Class frm_ChangeData
             ocmd_SelectCommand = New System.Data.OleDb.OleDbCommand(strSQL.ToString(), m_DataConnection)
 
             'データリーダーの設定
-            odta_SelectAdapter = ocmd_SelectCommand.ExecuteReader()
+            odr_DataReader = ocmd_SelectCommand.ExecuteReader()
 
             ' The path is used as typed; fncInputCheck has already checked its prefix and
             ' extension.
@@ -287,7 +287,7 @@ Public Class frm_ChangeData
             ' Resets the wait cursor set in fncInputCheck. The Exit Sub paths inside the Try also
             ' pass through here.
             Cursor.Current = System.Windows.Forms.Cursors.Default
-            If Not odta_SelectAdapter Is Nothing Then odta_SelectAdapter.Close()
+            If Not odr_DataReader Is Nothing Then odr_DataReader.Close()
             If Not m_DataConnection Is Nothing Then m_DataConnection.Close()
 
         End Try
@@ -302,7 +302,7 @@ Public Class frm_ChangeData
         ' category and goes up once for every section header, item, spec and subtotal row written.
         Dim strSQL As System.Text.StringBuilder
         Dim ocmd_SelectCommand As System.Data.OleDb.OleDbCommand = Nothing
-        Dim odta_SelectAdapter As System.Data.OleDb.OleDbDataReader = Nothing
+        Dim odr_DataReader As System.Data.OleDb.OleDbDataReader = Nothing
         Dim istr_OrderByString As String = ""
 
         strSQL = New System.Text.StringBuilder()
@@ -322,7 +322,7 @@ Public Class frm_ChangeData
             ocmd_SelectCommand = New System.Data.OleDb.OleDbCommand(strSQL.ToString(), m_DataConnection)
 
             'データリーダーの設定
-            odta_SelectAdapter = ocmd_SelectCommand.ExecuteReader()
+            odr_DataReader = ocmd_SelectCommand.ExecuteReader()
 
             objSW = New System.IO.StreamWriter(FilePath, False, objEncoding)
 
@@ -339,50 +339,50 @@ Public Class frm_ChangeData
                 Dim KikakuCount As Integer = 3
                 Dim KikauCount2 As Integer = 1
 
-                While (odta_SelectAdapter.Read)
+                While (odr_DataReader.Read)
                     ' This is a control break on the category code. A section still open from the
                     ' previous category is closed with its subtotal row before the new category
                     ' row is written.
-                    If kJud <> CText.gco_Ckara(odta_SelectAdapter("FST_明細別工種・科目コード")) Then
+                    If kJud <> CText.gco_Ckara(odr_DataReader("FST_明細別工種・科目コード")) Then
                         If NaiGai <> "" Then
                             CISumCommentRow(objSW, CountKamoku, MeisaiRow, NaiGai)
                             MeisaiRow += 1
                         End If
 
                         CountKamoku += 1
-                        KeepKamoku = CText.gco_Ckara(odta_SelectAdapter("FST_科目"))
-                        CIKamokuRow(objSW, CountKamoku, KeepKamoku, CText.gco_Ckara(odta_SelectAdapter("FST_建設資機材コード")), CText.gco_Ckara(odta_SelectAdapter("FST_設計記号・機器記号")),
-                                    CText.gco_Ckara(odta_SelectAdapter("FST_明細別工種・科目コード")), CText.gco_Ckara(odta_SelectAdapter("FST_詳細部位表示順コード")), CText.gco_Ckara(odta_SelectAdapter("FST_定価")),
-                                    CText.gco_Ckara(odta_SelectAdapter("FST_単価掛率")), CText.gco_Ckara(odta_SelectAdapter("FST_仕分け区分")))
+                        KeepKamoku = CText.gco_Ckara(odr_DataReader("FST_科目"))
+                        CIKamokuRow(objSW, CountKamoku, KeepKamoku, CText.gco_Ckara(odr_DataReader("FST_建設資機材コード")), CText.gco_Ckara(odr_DataReader("FST_設計記号・機器記号")),
+                                    CText.gco_Ckara(odr_DataReader("FST_明細別工種・科目コード")), CText.gco_Ckara(odr_DataReader("FST_詳細部位表示順コード")), CText.gco_Ckara(odr_DataReader("FST_定価")),
+                                    CText.gco_Ckara(odr_DataReader("FST_単価掛率")), CText.gco_Ckara(odr_DataReader("FST_仕分け区分")))
                         MeisaiRow = 1
                         NaiGai = ""
                         KeepKikakuRow = 1
                     End If
 
                     '内部記号が"9"の場合は集計時にセット
-                    If CText.gco_Ckara(odta_SelectAdapter("内部外部区分コード")) <> "9" Then
+                    If CText.gco_Ckara(odr_DataReader("内部外部区分コード")) <> "9" Then
                         ' Reached only for codes other than "9". When the code changes, the open
                         ' section is closed with a subtotal and a new section header follows. For
                         ' example, codes 1, 1, 2 in one category give header(1), item, item,
                         ' subtotal(1), header(2), item.
-                        If NaiGai <> CText.gco_Ckara(odta_SelectAdapter("内部外部区分コード")) Then
+                        If NaiGai <> CText.gco_Ckara(odr_DataReader("内部外部区分コード")) Then
                             If NaiGai <> "" Then
                                 CISumCommentRow(objSW, CountKamoku, MeisaiRow, NaiGai)
                                 MeisaiRow += 1
                             End If
-                            NaiGai = CText.gco_Ckara(odta_SelectAdapter("内部外部区分コード"))
+                            NaiGai = CText.gco_Ckara(odr_DataReader("内部外部区分コード"))
                             CICommentRow(objSW, CountKamoku, MeisaiRow, NaiGai)
                             MeisaiRow += 1
                         End If
                     End If
                     ' kJud is updated after the break checks, so the next row compares against
                     ' this row's category.
-                    kJud = CText.gco_Ckara(odta_SelectAdapter("FST_明細別工種・科目コード"))
-                    CIMeisaiRow(objSW, CountKamoku, MeisaiRow, CText.gco_Ckara(odta_SelectAdapter("FST_品名・名称")), CText.gco_Ckara(odta_SelectAdapter("FST_規格・仕様・摘要1")),
-                               CText.gco_Ckara(odta_SelectAdapter("FST_規格・仕様・摘要2")), CStr(CText.gco_CDecZero(odta_SelectAdapter("SUM_明細数量"))), CText.gco_Ckara(odta_SelectAdapter("FST_明細数量単位")),
-                               CText.gco_Ckara(odta_SelectAdapter("FST_単価")), CText.gco_Ckara(odta_SelectAdapter("FST_明細別備考欄")), CText.gco_Ckara(odta_SelectAdapter("FST_建設資機材コード")),
-                               CText.gco_Ckara(odta_SelectAdapter("FST_設計記号・機器記号")), CText.gco_Ckara(odta_SelectAdapter("FST_明細別工種・科目コード")), CText.gco_Ckara(odta_SelectAdapter("FST_詳細部位表示順コード")),
-                               CText.gco_Ckara(odta_SelectAdapter("FST_定価")), CText.gco_Ckara(odta_SelectAdapter("FST_単価掛率")), CText.gco_Ckara(odta_SelectAdapter("FST_仕分け区分")), CText.gco_Ckara(odta_SelectAdapter("FST_詳細部位")))
+                    kJud = CText.gco_Ckara(odr_DataReader("FST_明細別工種・科目コード"))
+                    CIMeisaiRow(objSW, CountKamoku, MeisaiRow, CText.gco_Ckara(odr_DataReader("FST_品名・名称")), CText.gco_Ckara(odr_DataReader("FST_規格・仕様・摘要1")),
+                               CText.gco_Ckara(odr_DataReader("FST_規格・仕様・摘要2")), CStr(CText.gco_CDecZero(odr_DataReader("SUM_明細数量"))), CText.gco_Ckara(odr_DataReader("FST_明細数量単位")),
+                               CText.gco_Ckara(odr_DataReader("FST_単価")), CText.gco_Ckara(odr_DataReader("FST_明細別備考欄")), CText.gco_Ckara(odr_DataReader("FST_建設資機材コード")),
+                               CText.gco_Ckara(odr_DataReader("FST_設計記号・機器記号")), CText.gco_Ckara(odr_DataReader("FST_明細別工種・科目コード")), CText.gco_Ckara(odr_DataReader("FST_詳細部位表示順コード")),
+                               CText.gco_Ckara(odr_DataReader("FST_定価")), CText.gco_Ckara(odr_DataReader("FST_単価掛率")), CText.gco_Ckara(odr_DataReader("FST_仕分け区分")), CText.gco_Ckara(odr_DataReader("FST_詳細部位")))
 
                     MeisaiRow += 1
                     ' KikauCount2 numbers the spec rows of one item from 1. It is written as a
@@ -396,12 +396,12 @@ Public Class frm_ChangeData
                     ' are filled. For example, spec3 "A", spec4 "B" and spec5 blank give one spec
                     ' row. Specs 1 and 2 already went on the item row.
                     For KikakuCount = 3 To 50 Step 2
-                        If CText.gco_Ckara(odta_SelectAdapter("FST_規格・仕様・摘要" & KikakuCount)) = "" Then
+                        If CText.gco_Ckara(odr_DataReader("FST_規格・仕様・摘要" & KikakuCount)) = "" Then
                             Exit For
                         End If
 
-                        CIKikakuCommentRow(objSW, CountKamoku, MeisaiRow, KikauCount2, CText.gco_Ckara(odta_SelectAdapter("FST_規格・仕様・摘要" & KikakuCount)),
-                                           CText.gco_Ckara(odta_SelectAdapter("FST_規格・仕様・摘要" & KikakuCount + 1)))
+                        CIKikakuCommentRow(objSW, CountKamoku, MeisaiRow, KikauCount2, CText.gco_Ckara(odr_DataReader("FST_規格・仕様・摘要" & KikakuCount)),
+                                           CText.gco_Ckara(odr_DataReader("FST_規格・仕様・摘要" & KikakuCount + 1)))
                         MeisaiRow += 1
                         KikauCount2 += 1
                     Next
@@ -433,7 +433,7 @@ Public Class frm_ChangeData
 
         Finally
             If Not objSW Is Nothing Then objSW.Close()
-            If Not odta_SelectAdapter Is Nothing Then odta_SelectAdapter.Close()
+            If Not odr_DataReader Is Nothing Then odr_DataReader.Close()
         End Try
     End Function
 
@@ -444,7 +444,7 @@ Public Class frm_ChangeData
         ' Totals are written innermost first.
         Dim strSQL As System.Text.StringBuilder
         Dim ocmd_SelectCommand As System.Data.OleDb.OleDbCommand = Nothing
-        Dim odta_SelectAdapter As System.Data.OleDb.OleDbDataReader = Nothing
+        Dim odr_DataReader As System.Data.OleDb.OleDbDataReader = Nothing
         Dim istr_OrderByString As String = ""
 
         strSQL = New System.Text.StringBuilder()
@@ -467,7 +467,7 @@ Public Class frm_ChangeData
             ocmd_SelectCommand = New System.Data.OleDb.OleDbCommand(strSQL.ToString(), m_DataConnection)
 
             'データリーダーの設定
-            odta_SelectAdapter = ocmd_SelectCommand.ExecuteReader()
+            odr_DataReader = ocmd_SelectCommand.ExecuteReader()
 
             objSW = New System.IO.StreamWriter(FilePath, False, objEncoding)
 
@@ -484,8 +484,8 @@ Public Class frm_ChangeData
                 Dim KeepKikakuRow As Integer = 1
                 Dim MeisaiRowNo As Integer = 1
 
-                While (odta_SelectAdapter.Read)
-                    If kJud <> CText.gco_Ckara(odta_SelectAdapter("FST_明細別工種・科目コード")) Then
+                While (odr_DataReader.Read)
+                    If kJud <> CText.gco_Ckara(odr_DataReader("FST_明細別工種・科目コード")) Then
                         If NaiGai <> "" Then
                             SumCommentRow(objSW, CountKamoku, MeisaiRowNo, NaiGai)
                             MeisaiRowNo += 1
@@ -497,7 +497,7 @@ Public Class frm_ChangeData
                         End If
 
                         CountKamoku += 1
-                        KeepKamoku = CText.gco_Ckara(odta_SelectAdapter("FST_科目"))
+                        KeepKamoku = CText.gco_Ckara(odr_DataReader("FST_科目"))
                         KamokuRow(objSW, CountKamoku, KeepKamoku)
                         ' Row numbers restart in each category, so a row is identified by category
                         ' number plus row number.
@@ -507,32 +507,32 @@ Public Class frm_ChangeData
                     End If
 
                     '内部記号が"9"の場合は集計時にセット
-                    If CText.gco_Ckara(odta_SelectAdapter("内部外部区分コード")) <> "9" Then
-                        If NaiGai <> CText.gco_Ckara(odta_SelectAdapter("内部外部区分コード")) Then
+                    If CText.gco_Ckara(odr_DataReader("内部外部区分コード")) <> "9" Then
+                        If NaiGai <> CText.gco_Ckara(odr_DataReader("内部外部区分コード")) Then
                             If NaiGai <> "" Then
                                 SumCommentRow(objSW, CountKamoku, MeisaiRowNo, NaiGai)
                                 MeisaiRowNo += 1
                             End If
-                            NaiGai = CText.gco_Ckara(odta_SelectAdapter("内部外部区分コード"))
+                            NaiGai = CText.gco_Ckara(odr_DataReader("内部外部区分コード"))
                             CommentRow(objSW, CountKamoku, MeisaiRowNo, NaiGai)
                             MeisaiRowNo += 1
                         End If
                     End If
-                    kJud = CText.gco_Ckara(odta_SelectAdapter("FST_明細別工種・科目コード"))
-                    MeisaiRow(objSW, CountKamoku, MeisaiRowNo, CText.gco_Ckara(odta_SelectAdapter("FST_品名・名称")), CText.gco_Ckara(odta_SelectAdapter("FST_規格・仕様・摘要1")), _
-                               CText.gco_Ckara(odta_SelectAdapter("FST_規格・仕様・摘要2")), CStr(CText.gco_CDecZero(odta_SelectAdapter("SUM_明細数量"))), CText.gco_Ckara(odta_SelectAdapter("FST_明細数量単位")), _
-                               CText.gco_Ckara(odta_SelectAdapter("FST_単価")), CText.gco_Ckara(odta_SelectAdapter("FST_明細別備考欄")), CText.gco_Ckara(odta_SelectAdapter("FST_詳細部位")))
+                    kJud = CText.gco_Ckara(odr_DataReader("FST_明細別工種・科目コード"))
+                    MeisaiRow(objSW, CountKamoku, MeisaiRowNo, CText.gco_Ckara(odr_DataReader("FST_品名・名称")), CText.gco_Ckara(odr_DataReader("FST_規格・仕様・摘要1")), _
+                               CText.gco_Ckara(odr_DataReader("FST_規格・仕様・摘要2")), CStr(CText.gco_CDecZero(odr_DataReader("SUM_明細数量"))), CText.gco_Ckara(odr_DataReader("FST_明細数量単位")), _
+                               CText.gco_Ckara(odr_DataReader("FST_単価")), CText.gco_Ckara(odr_DataReader("FST_明細別備考欄")), CText.gco_Ckara(odr_DataReader("FST_詳細部位")))
 
                     MeisaiRowNo += 1
                     NextKikakuCount = 3
 
                     For NextKikakuCount = 3 To 50 Step 2
-                        If CText.gco_Ckara(odta_SelectAdapter("FST_規格・仕様・摘要" & NextKikakuCount)) = "" Then
+                        If CText.gco_Ckara(odr_DataReader("FST_規格・仕様・摘要" & NextKikakuCount)) = "" Then
                             Exit For
                         End If
 
-                        KikakuCommentRow(objSW, CountKamoku, MeisaiRowNo, CText.gco_Ckara(odta_SelectAdapter("FST_規格・仕様・摘要" & NextKikakuCount)), _
-                                           CText.gco_Ckara(odta_SelectAdapter("FST_規格・仕様・摘要" & NextKikakuCount + 1)))
+                        KikakuCommentRow(objSW, CountKamoku, MeisaiRowNo, CText.gco_Ckara(odr_DataReader("FST_規格・仕様・摘要" & NextKikakuCount)), _
+                                           CText.gco_Ckara(odr_DataReader("FST_規格・仕様・摘要" & NextKikakuCount + 1)))
                         MeisaiRowNo += 1
                         If NextKikakuCount = 47 Then
                             NextKikakuCount = 47
@@ -563,7 +563,7 @@ Public Class frm_ChangeData
 
         Finally
             If Not objSW Is Nothing Then objSW.Close()
-            If Not odta_SelectAdapter Is Nothing Then odta_SelectAdapter.Close()
+            If Not odr_DataReader Is Nothing Then odr_DataReader.Close()
         End Try
     End Function
 
@@ -572,7 +572,7 @@ Public Class frm_ChangeData
         ' symbol, code, price, rate and sort columns. It also writes a cih file beside the output.
         Dim strSQL As System.Text.StringBuilder
         Dim ocmd_SelectCommand As System.Data.OleDb.OleDbCommand = Nothing
-        Dim odta_SelectAdapter As System.Data.OleDb.OleDbDataReader = Nothing
+        Dim odr_DataReader As System.Data.OleDb.OleDbDataReader = Nothing
         Dim istr_OrderByString As String = ""
 
         strSQL = New System.Text.StringBuilder()
@@ -595,7 +595,7 @@ Public Class frm_ChangeData
             ocmd_SelectCommand = New System.Data.OleDb.OleDbCommand(strSQL.ToString(), m_DataConnection)
 
             'データリーダーの設定
-            odta_SelectAdapter = ocmd_SelectCommand.ExecuteReader()
+            odr_DataReader = ocmd_SelectCommand.ExecuteReader()
 
             objSW = New System.IO.StreamWriter(FilePath, False, objEncoding)
             ExKoujiNameRow(objSW)
@@ -611,8 +611,8 @@ Public Class frm_ChangeData
                 Dim MeisaiRow As Integer = 1
                 Dim NaiGai As String = "" '内部外部区分
 
-                While (odta_SelectAdapter.Read)
-                    If kJud <> CText.gco_Ckara(odta_SelectAdapter("FST_明細別工種・科目コード")) Then
+                While (odr_DataReader.Read)
+                    If kJud <> CText.gco_Ckara(odr_DataReader("FST_明細別工種・科目コード")) Then
                         If NaiGai <> "" Then
                             SumCommentRow(objSW, CountKamoku, MeisaiRow, NaiGai)
                             MeisaiRow += 1
@@ -622,45 +622,45 @@ Public Class frm_ChangeData
                         End If
 
                         CountKamoku += 1
-                        KeepKamoku = CText.gco_Ckara(odta_SelectAdapter("FST_科目"))
-                        ExKamokuRow(objSW, CountKamoku, KeepKamoku, CText.gco_Ckara(odta_SelectAdapter("FST_建設資機材コード")), CText.gco_Ckara(odta_SelectAdapter("FST_設計記号・機器記号")),
-                                    CText.gco_Ckara(odta_SelectAdapter("FST_明細別工種・科目コード")), CText.gco_Ckara(odta_SelectAdapter("FST_詳細部位表示順コード")), CText.gco_Ckara(odta_SelectAdapter("FST_定価")),
-                                    CText.gco_Ckara(odta_SelectAdapter("FST_単価掛率")), CText.gco_Ckara(odta_SelectAdapter("FST_仕分け区分")))
+                        KeepKamoku = CText.gco_Ckara(odr_DataReader("FST_科目"))
+                        ExKamokuRow(objSW, CountKamoku, KeepKamoku, CText.gco_Ckara(odr_DataReader("FST_建設資機材コード")), CText.gco_Ckara(odr_DataReader("FST_設計記号・機器記号")),
+                                    CText.gco_Ckara(odr_DataReader("FST_明細別工種・科目コード")), CText.gco_Ckara(odr_DataReader("FST_詳細部位表示順コード")), CText.gco_Ckara(odr_DataReader("FST_定価")),
+                                    CText.gco_Ckara(odr_DataReader("FST_単価掛率")), CText.gco_Ckara(odr_DataReader("FST_仕分け区分")))
                         MeisaiRow = 1
                         NaiGai = ""
                         KeepKikakuRow = 1
                     End If
 
                     '内部記号が"9"の場合は集計時にセット
-                    If CText.gco_Ckara(odta_SelectAdapter("内部外部区分コード")) <> "9" Then
-                        If NaiGai <> CText.gco_Ckara(odta_SelectAdapter("内部外部区分コード")) Then
+                    If CText.gco_Ckara(odr_DataReader("内部外部区分コード")) <> "9" Then
+                        If NaiGai <> CText.gco_Ckara(odr_DataReader("内部外部区分コード")) Then
                             If NaiGai <> "" Then
                                 SumCommentRow(objSW, CountKamoku, MeisaiRow, NaiGai)
                                 MeisaiRow += 1
                             End If
-                            NaiGai = CText.gco_Ckara(odta_SelectAdapter("内部外部区分コード"))
+                            NaiGai = CText.gco_Ckara(odr_DataReader("内部外部区分コード"))
                             CommentRow(objSW, CountKamoku, MeisaiRow, NaiGai)
                             MeisaiRow += 1
                         End If
                     End If
-                    kJud = CText.gco_Ckara(odta_SelectAdapter("FST_明細別工種・科目コード"))
-                    ExMeisaiRow(objSW, CountKamoku, MeisaiRow, CText.gco_Ckara(odta_SelectAdapter("FST_品名・名称")), CText.gco_Ckara(odta_SelectAdapter("FST_規格・仕様・摘要1")), _
-                               CText.gco_Ckara(odta_SelectAdapter("FST_規格・仕様・摘要2")), CStr(CText.gco_CDecZero(odta_SelectAdapter("SUM_明細数量"))), CText.gco_Ckara(odta_SelectAdapter("FST_明細数量単位")), _
-                               CText.gco_Ckara(odta_SelectAdapter("FST_単価")), CText.gco_Ckara(odta_SelectAdapter("FST_明細別備考欄")), CText.gco_Ckara(odta_SelectAdapter("FST_建設資機材コード")),
-                               CText.gco_Ckara(odta_SelectAdapter("FST_設計記号・機器記号")), CText.gco_Ckara(odta_SelectAdapter("FST_明細別工種・科目コード")), CText.gco_Ckara(odta_SelectAdapter("FST_詳細部位表示順コード")),
-                               CText.gco_Ckara(odta_SelectAdapter("FST_定価")), CText.gco_Ckara(odta_SelectAdapter("FST_単価掛率")), CText.gco_Ckara(odta_SelectAdapter("FST_仕分け区分")), CText.gco_Ckara(odta_SelectAdapter("FST_詳細部位")))
+                    kJud = CText.gco_Ckara(odr_DataReader("FST_明細別工種・科目コード"))
+                    ExMeisaiRow(objSW, CountKamoku, MeisaiRow, CText.gco_Ckara(odr_DataReader("FST_品名・名称")), CText.gco_Ckara(odr_DataReader("FST_規格・仕様・摘要1")), _
+                               CText.gco_Ckara(odr_DataReader("FST_規格・仕様・摘要2")), CStr(CText.gco_CDecZero(odr_DataReader("SUM_明細数量"))), CText.gco_Ckara(odr_DataReader("FST_明細数量単位")), _
+                               CText.gco_Ckara(odr_DataReader("FST_単価")), CText.gco_Ckara(odr_DataReader("FST_明細別備考欄")), CText.gco_Ckara(odr_DataReader("FST_建設資機材コード")),
+                               CText.gco_Ckara(odr_DataReader("FST_設計記号・機器記号")), CText.gco_Ckara(odr_DataReader("FST_明細別工種・科目コード")), CText.gco_Ckara(odr_DataReader("FST_詳細部位表示順コード")),
+                               CText.gco_Ckara(odr_DataReader("FST_定価")), CText.gco_Ckara(odr_DataReader("FST_単価掛率")), CText.gco_Ckara(odr_DataReader("FST_仕分け区分")), CText.gco_Ckara(odr_DataReader("FST_詳細部位")))
 
                     MeisaiRow += 1
 
-                    Dim NumStr As String = CText.gco_Ckara(odta_SelectAdapter("FST_建設資機材コード"))
+                    Dim NumStr As String = CText.gco_Ckara(odr_DataReader("FST_建設資機材コード"))
 
                     For NextKikakuCount = 3 To 50 Step 2
-                        If CText.gco_Ckara(odta_SelectAdapter("FST_規格・仕様・摘要" & NextKikakuCount)) = "" Then
+                        If CText.gco_Ckara(odr_DataReader("FST_規格・仕様・摘要" & NextKikakuCount)) = "" Then
                             Exit For
                         End If
 
-                        KikakuCommentRow(objSW, CountKamoku, MeisaiRow, CText.gco_Ckara(odta_SelectAdapter("FST_規格・仕様・摘要" & NextKikakuCount)),
-                                           CText.gco_Ckara(odta_SelectAdapter("FST_規格・仕様・摘要" & NextKikakuCount + 1)))
+                        KikakuCommentRow(objSW, CountKamoku, MeisaiRow, CText.gco_Ckara(odr_DataReader("FST_規格・仕様・摘要" & NextKikakuCount)),
+                                           CText.gco_Ckara(odr_DataReader("FST_規格・仕様・摘要" & NextKikakuCount + 1)))
                         MeisaiRow += 1
                         If NextKikakuCount = 47 Then
                             NextKikakuCount = 47
@@ -697,7 +697,7 @@ Public Class frm_ChangeData
 
         Finally
             If Not objSW Is Nothing Then objSW.Close()
-            If Not odta_SelectAdapter Is Nothing Then odta_SelectAdapter.Close()
+            If Not odr_DataReader Is Nothing Then odr_DataReader.Close()
         End Try
     End Function
 
@@ -1473,7 +1473,7 @@ Public Class frm_ChangeData
         Dim BiKou As String = ""
         Dim SyousaiBuff As String = ""
         Dim Kikaku_NoTemp As String = ""
-        Dim BikouInt As Integer = 100
+        Dim iHanni As Integer = 100
         Dim ByteCount As Integer
         With pobj_Writer
             ' The key is "0001", then the category as 4 digits, then the row as 4 digits. For
@@ -1508,7 +1508,7 @@ Public Class frm_ChangeData
             ' Rounds to 2 decimals by scaling by 100. For example, 1.236 becomes Int(123.6 + 0.5)
             ' = 124, giving 1.24. Int rounds down, so halves always round toward positive
             ' infinity.
-            MeisaiSu = CStr(Int(CDbl(MeisaiSu) * BikouInt + 0.5) / BikouInt)
+            MeisaiSu = CStr(Int(CDbl(MeisaiSu) * iHanni + 0.5) / iHanni)
             .Write(MeisaiSu & vbTab)
             .Write(MidB(MeisaiTani, 1, 4) & vbTab)
             ' An empty unit price is written as 0, not left empty.
@@ -1540,7 +1540,7 @@ Public Class frm_ChangeData
         Dim SyousaiBuff As String = ""
         Dim Kikaku_NoTemp As String = ""
 
-        Dim BikouInt As Integer = 100
+        Dim iHanni As Integer = 100
 
         Dim ByteCount As Integer
 
@@ -1589,7 +1589,7 @@ Public Class frm_ChangeData
             End If
             .Write(","c)
             ' Same rounding to 2 decimals as in CIMeisaiRow.
-            MeisaiSu = CStr(Int(CDbl(MeisaiSu) * BikouInt + 0.5) / BikouInt)
+            MeisaiSu = CStr(Int(CDbl(MeisaiSu) * iHanni + 0.5) / iHanni)
             .Write(MeisaiSu)  '12
             .Write(","c)
             .Write(MidB(MeisaiTani, 1, 4))  '13
@@ -1641,7 +1641,7 @@ Public Class frm_ChangeData
         Dim BiKou As String = ""
         Dim SyousaiBuff As String = ""
         Dim Kikaku_NoTemp As String = ""
-        Dim BikouInt As Integer = 100
+        Dim iHanni As Integer = 100
         Dim ByteCount As Integer
 
         With pobj_Writer
@@ -1683,7 +1683,7 @@ Public Class frm_ChangeData
                 .Write(Kikaku2)  '11
             End If
             .Write(","c)
-            MeisaiSu = CStr(Int(CDbl(MeisaiSu) * BikouInt + 0.5) / BikouInt)
+            MeisaiSu = CStr(Int(CDbl(MeisaiSu) * iHanni + 0.5) / iHanni)
             .Write(MeisaiSu)  '12
             .Write(","c)
             .Write(MidB(MeisaiTani, 1, 4))  '13

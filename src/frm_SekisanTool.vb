@@ -1229,7 +1229,7 @@ Public Class frm_SekisanTool
     Private Sub fco_ReferInputFileName()
         ' Created up front so that the Finally block can always call Close. This also covers a
         ' cancelled dialog, which leaves through Exit Sub.
-        Dim mobj_Sekisantool As New frm_StBar
+        Dim mobj_frm_StBar As New frm_StBar
         Try
             Dim strFilePath As String = "C:\Documents and Settings\User\デスクトップ\"
             Const strSeparator As String = ","
@@ -1256,8 +1256,8 @@ Public Class frm_SekisanTool
                 ' Reads the whole file into memory. strCSV is shared and is also the source for
                 ' the numbered text view.
                 strCSV = System.IO.File.ReadAllLines(strFileName, System.Text.Encoding.GetEncoding("shift_jis"))
-                mobj_Sekisantool = New frm_StBar("", "", strCSV.Count)
-                mobj_Sekisantool.Show()
+                mobj_frm_StBar = New frm_StBar("", "", strCSV.Count)
+                mobj_frm_StBar.Show()
 
                 IsCSVSekisanCnt = 0
                 Dim ColCount As Integer
@@ -1282,8 +1282,8 @@ Public Class frm_SekisanTool
                         End While
                     End With
                     IsCSVSekisanCnt += 1
-                    mobj_Sekisantool.ps_Proccess("インポート中", IsCSVSekisanCnt)
-                    mobj_Sekisantool.Refresh()
+                    mobj_frm_StBar.ps_Proccess("インポート中", IsCSVSekisanCnt)
+                    mobj_frm_StBar.Refresh()
                 End While
                 txt_InputFileName.Text = strFileName
                 ShebetsuDataPathArr = strFileName.Split(IO.Path.DirectorySeparatorChar)
@@ -1310,7 +1310,7 @@ Public Class frm_SekisanTool
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly)
         Finally
-            mobj_Sekisantool.Close()
+            mobj_frm_StBar.Close()
             spdSekisanMsg.Width = Me.Width - 35
             spdSekisanMsg.Height = Me.Height - 170
             txtFile.Width = Me.Width - 35
@@ -1620,11 +1620,11 @@ Public Class frm_SekisanTool
         Dim intRowCount = spdErrorList_Sheet1.Models.Selection.LeadRow
         Dim intRowNo As Integer = Integer.Parse(spdErrorList_Sheet1.Cells(intRowCount, 0).Value)
         Dim Remarks As String
-        Dim IndexOfKnow As Integer
+        Dim IndexOfColon As Integer
 
         Remarks = spdErrorList_Sheet1.Cells(intRowCount, 2).Value
-        IndexOfKnow = Remarks.IndexOf("：")
-        ColomnName = Remarks.Substring(0, IndexOfKnow)
+        IndexOfColon = Remarks.IndexOf("：")
+        ColomnName = Remarks.Substring(0, IndexOfColon)
         With spdSekisanMsg_Sheet1
             While ColumnCount < spdSekisanMsg_Sheet1.ColumnCount
                 If .Columns(ColumnCount).Label = ColomnName Then

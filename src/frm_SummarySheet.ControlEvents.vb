@@ -18,7 +18,7 @@ Partial Public Class frm_SummarySheet
     ''' <summary>
     ''' ボタンイベントプロパティ End 終了ボタンクリックで処理
     ''' </summary>
-    Private Sub btnEnd_Click_1(ByVal sender As Object, ByVal e As EventArgs) Handles btnEnd.Click
+    Private Sub btnEnd_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnEnd.Click
         ' Any error while closing is shown in a message box rather than passed on.
         Try
             ' フォームを閉じる

@@ -72,9 +72,9 @@ Partial Public Class frm_SummarySheet
     '*　機能　：　システムメニューの×ボタン押下時処理
     '*
     'フォームクロージングイベント
-    Private Sub frm_26010_010_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frm_SummarySheet_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
-            Dim cmdCAstExcel As OleDb.OleDbCommand
+            Dim cmdDelete As OleDb.OleDbCommand
             Dim strSQL As New StringBuilder         'SQL分
             Dim cOleDbTran As OleDb.OleDbTransaction
             m_DataConnection = 建築積算データチェックツール.frm_SekisanTool.GetConection()
@@ -86,9 +86,9 @@ Partial Public Class frm_SummarySheet
                 .Append(" DELETE * FROM ")
                 .Append("[建築積算メッセージファイル]")
             End With
-            cmdCAstExcel = New OleDb.OleDbCommand(strSQL.ToString, m_DataConnection)
-            cmdCAstExcel.Transaction = cOleDbTran
-            cmdCAstExcel.ExecuteNonQuery()
+            cmdDelete = New OleDb.OleDbCommand(strSQL.ToString, m_DataConnection)
+            cmdDelete.Transaction = cOleDbTran
+            cmdDelete.ExecuteNonQuery()
 
             ' If any step fails, the message is shown and the form still closes, but the main
             ' screen is not made visible again.

@@ -231,8 +231,8 @@ Partial Public Class frm_SummarySheet
     Private Function fco_SyoukeiSpread() As Boolean
         Dim x As Integer = 0
         Dim i As Integer = 0
-        Dim result As Double = 0
-        Dim aux As Double = 0
+        Dim resultKouku As Double = 0
+        Dim resultZone As Double = 0
         Dim resultTou As Double = 0
         Dim resultNaigai As Double = 0
         Dim resultType As Double = 0
@@ -242,8 +242,8 @@ Partial Public Class frm_SummarySheet
         Try
 
             While x < spd_Upper_Sheet1.Columns.Count
-                result = 0
-                aux = 0
+                resultKouku = 0
+                resultZone = 0
                 resultTou = 0
                 resultNaigai = 0
                 resultType = 0
@@ -254,8 +254,8 @@ Partial Public Class frm_SummarySheet
                         ' A level-labelled row never adds to the sums, so a subtotal is never
                         ' counted into another subtotal here.
                         If .Cells(i, x + 9).Value <> "" AndAlso .Cells(i, 8).Value = "" Then
-                            result = result + Double.Parse(CText.gco_CDecZero(.Cells(i, x + 9).Value))
-                            aux = aux + Double.Parse(CText.gco_CDecZero(.Cells(i, x + 9).Value))
+                            resultKouku = resultKouku + Double.Parse(CText.gco_CDecZero(.Cells(i, x + 9).Value))
+                            resultZone = resultZone + Double.Parse(CText.gco_CDecZero(.Cells(i, x + 9).Value))
                             resultTou = resultTou + Double.Parse(CText.gco_CDecZero(.Cells(i, x + 9).Value))
                             resultNaigai = resultNaigai + Double.Parse(CText.gco_CDecZero(.Cells(i, x + 9).Value))
                             resultType = resultType + Double.Parse(CText.gco_CDecZero(.Cells(i, x + 9).Value))
@@ -295,16 +295,16 @@ Partial Public Class frm_SummarySheet
                             resultTou = 0
                         End If
                         If .Cells(i, 8).Value = "ゾーン" Then
-                            aux = Int(aux * iHanni + 0.5) / iHanni
-                            .Cells(i, x + 9).Value = CDbl(CText.gco_CDecZero(aux)).ToString("F")
+                            resultZone = Int(resultZone * iHanni + 0.5) / iHanni
+                            .Cells(i, x + 9).Value = CDbl(CText.gco_CDecZero(resultZone)).ToString("F")
                             .Cells(i, x + 9).HorizontalAlignment = FarPoint.Win.Spread.CellHorizontalAlignment.Right
-                            aux = 0
+                            resultZone = 0
                         End If
                         If .Cells(i, 8).Value = "工区" Then
-                            result = Int(result * iHanni + 0.5) / iHanni
-                            .Cells(i, x + 9).Value = CDbl(CText.gco_CDecZero(result)).ToString("F")
+                            resultKouku = Int(resultKouku * iHanni + 0.5) / iHanni
+                            .Cells(i, x + 9).Value = CDbl(CText.gco_CDecZero(resultKouku)).ToString("F")
                             .Cells(i, x + 9).HorizontalAlignment = FarPoint.Win.Spread.CellHorizontalAlignment.Right
-                            result = 0
+                            resultKouku = 0
                         End If
                         i += 1
                     End While

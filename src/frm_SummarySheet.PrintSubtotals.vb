@@ -28,7 +28,7 @@ Partial Public Class frm_SummarySheet
 		Dim Cell As ExcelCreator.XlsCreator
 		Dim CellPos As String = ""
 		Dim LowerCol As Integer = 8
-		Dim LowerRow As Integer = 0
+		Dim colpage As Integer = 0
 		Dim SumCount As Integer = 0
 		Dim RowCountStart As Integer = 2
 		Dim Ilen As Integer = spd_Lower_Sheet1.Rows.Count
@@ -36,8 +36,8 @@ Partial Public Class frm_SummarySheet
 		Try
 
 			Cell = XlsCreator1
-			' Every call starts on sheet 0. LowerRow counts sheets, not rows.
-			Cell.SheetNo = LowerRow
+			' Every call starts on sheet 0. colpage counts sheets.
+			Cell.SheetNo = colpage
 			If spd_Lower_Sheet1.Cells(LowRowCount, 8).Value = "工区" Then
 				' LowerCol moves on only for a spreadsheet column that OutRoomInfo writes: one whose
 				' last row (合計) is not "0".
@@ -46,8 +46,8 @@ Partial Public Class frm_SummarySheet
 						' Each newly started sheet gets a HeyaNM call before any formula is written to
 						' it.
 						If Not LowerCol <= SheetMaxCol Then
-							LowerRow = LowerRow + 1
-							Cell.SheetNo = LowerRow
+							colpage = colpage + 1
+							Cell.SheetNo = colpage
 							Call HeyaNM(MaxRow, LowRowCount)
 							LowerCol = 8
 							SumCount = SumCount + 1
@@ -84,8 +84,8 @@ Partial Public Class frm_SummarySheet
 				While LowcolCount + 9 < spd_Lower_Sheet1.Columns.Count
 					If spd_Lower_Sheet1.Cells(Ilen - 1, LowcolCount + 9).Value <> "0" Then
 						If Not LowerCol <= SheetMaxCol Then
-							LowerRow = LowerRow + 1
-							Cell.SheetNo = LowerRow
+							colpage = colpage + 1
+							Cell.SheetNo = colpage
 							Call HeyaNM(MaxRow, LowRowCount)
 							LowerCol = 8
 							SumCount = SumCount + 1
@@ -114,8 +114,8 @@ Partial Public Class frm_SummarySheet
 				While LowcolCount + 9 < spd_Lower_Sheet1.Columns.Count
 					If spd_Lower_Sheet1.Cells(Ilen - 1, LowcolCount + 9).Value <> "0" Then
 						If Not LowerCol <= SheetMaxCol Then
-							LowerRow = LowerRow + 1
-							Cell.SheetNo = LowerRow
+							colpage = colpage + 1
+							Cell.SheetNo = colpage
 							Call HeyaNM(MaxRow, LowRowCount)
 							LowerCol = 8
 							SumCount = SumCount + 1
@@ -143,8 +143,8 @@ Partial Public Class frm_SummarySheet
 				While LowcolCount + 9 < spd_Lower_Sheet1.Columns.Count
 					If spd_Lower_Sheet1.Cells(Ilen - 1, LowcolCount + 9).Value <> "0" Then
 						If Not LowerCol <= SheetMaxCol Then
-							LowerRow = LowerRow + 1
-							Cell.SheetNo = LowerRow
+							colpage = colpage + 1
+							Cell.SheetNo = colpage
 							Call HeyaNM(MaxRow, LowRowCount)
 							LowerCol = 8
 							SumCount = SumCount + 1
@@ -172,8 +172,8 @@ Partial Public Class frm_SummarySheet
 				While LowcolCount + 9 < spd_Lower_Sheet1.Columns.Count
 					If spd_Lower_Sheet1.Cells(Ilen - 1, LowcolCount + 9).Value <> "0" Then
 						If Not LowerCol <= SheetMaxCol Then
-							LowerRow = LowerRow + 1
-							Cell.SheetNo = LowerRow
+							colpage = colpage + 1
+							Cell.SheetNo = colpage
 							Call HeyaNM(MaxRow, LowRowCount)
 							LowerCol = 8
 							SumCount = SumCount + 1
@@ -201,8 +201,8 @@ Partial Public Class frm_SummarySheet
 				While LowcolCount + 9 < spd_Lower_Sheet1.Columns.Count
 					If spd_Lower_Sheet1.Cells(Ilen - 1, LowcolCount + 9).Value <> "0" Then
 						If Not LowerCol <= SheetMaxCol Then
-							LowerRow = LowerRow + 1
-							Cell.SheetNo = LowerRow
+							colpage = colpage + 1
+							Cell.SheetNo = colpage
 							Call HeyaNM(MaxRow, LowRowCount)
 							LowerCol = 8
 							SumCount = SumCount + 1
@@ -232,8 +232,8 @@ Partial Public Class frm_SummarySheet
 				While LowcolCount + 9 < spd_Lower_Sheet1.Columns.Count
 					If spd_Lower_Sheet1.Cells(Ilen - 1, LowcolCount + 9).Value <> "0" Then
 						If Not LowerCol <= SheetMaxCol Then
-							LowerRow = LowerRow + 1
-							Cell.SheetNo = LowerRow
+							colpage = colpage + 1
+							Cell.SheetNo = colpage
 							Call HeyaNM(MaxRow, LowRowCount)
 							LowerCol = 8
 							SumCount = SumCount + 1

@@ -354,7 +354,7 @@ Partial Public Class frm_SummarySheet
         Dim fltValue As Double = 0
         Dim strHyojiValue As String = ""
         ' This is the rounding scale: 100 keeps two decimal places.
-        Dim intTotal As Integer = 100
+        Dim iHanni As Integer = 100
         Try
             With spd_Lower_Sheet1
                 For intColNo = 9 To .Columns.Count - 1         '20110525 C3配置変更
@@ -395,7 +395,7 @@ Partial Public Class frm_SummarySheet
                         ' Rounds half up to two decimals, for example 12.345 becomes Int(1234.5 +
                         ' 0.5) / 100 = 12.35. Int floors, so negatives round toward zero on a
                         ' half: -1.235 becomes -1.23.
-                        fltValue = Int(fltValue * intTotal + 0.5) / intTotal
+                        fltValue = Int(fltValue * iHanni + 0.5) / iHanni
                         ' "F" with no precision uses the current culture's number decimal digits.
                         ' A sum that rounds to zero, such as 0.1 + 0.2 - 0.3, shows 0.00.
                         .Cells(intRowNo - 1, intColNo).Value = CDbl(CText.gco_CDecZero(fltValue)).ToString("F")

@@ -33,7 +33,7 @@ Partial Public Class frm_SummarySheet
         tnode_AddTreeNode = New TreeNode
         odr_DataReader = Nothing
 
-        Dim WORK_3 As String = ""
+        Dim strNaigaiCode As String = ""
         Dim GStrSQL As New StringBuilder
 
         Dim Gcsw_Skbn As String = ""
@@ -120,13 +120,13 @@ Partial Public Class frm_SummarySheet
                             ' including "その他", gives "9". This must mirror the code-to-label mapping
                             ' used when the 内外 nodes are built.
                             If tre_Tree.SelectedNode.Text = "外部" Then
-                                WORK_3 = "1"
+                                strNaigaiCode = "1"
                             ElseIf tre_Tree.SelectedNode.Text = "内部" Then
-                                WORK_3 = "2"
+                                strNaigaiCode = "2"
                             ElseIf tre_Tree.SelectedNode.Text = "内外なし" Then
-                                WORK_3 = ""
+                                strNaigaiCode = ""
                             Else
-                                WORK_3 = "9"
+                                strNaigaiCode = "9"
                             End If
 
                             .Append("SELECT DISTINCT ")
@@ -137,7 +137,7 @@ Partial Public Class frm_SummarySheet
                             .Append(" WHERE 工区区分 = '" & Replace(CText.gco_Ckara(tre_Tree.SelectedNode.Parent.Parent.Parent.Text), "'", "''") & "' ")
                             .Append(" AND ゾーン区分 = '" & Replace(CText.gco_Ckara(tre_Tree.SelectedNode.Parent.Parent.Text), "'", "''") & "' ")
                             .Append(" AND 棟区分 = '" & Replace(CText.gco_Ckara(tre_Tree.SelectedNode.Parent.Text), "'", "''") & "' ")
-                            .Append(" AND iif(内部外部区分コード IS NULL, '', 内部外部区分コード) = '" & WORK_3 & "' ")
+                            .Append(" AND iif(内部外部区分コード IS NULL, '', 内部外部区分コード) = '" & strNaigaiCode & "' ")
 
 
                             .Append(" AND 躯体仕上コード =  '" & Gcsw_Skbn & "'")
@@ -148,13 +148,13 @@ Partial Public Class frm_SummarySheet
                             ' Same label-to-code mapping, taken from the parent because the
                             ' selected node here is a タイプ node.
                             If tre_Tree.SelectedNode.Parent.Text = "外部" Then
-                                WORK_3 = "1"
+                                strNaigaiCode = "1"
                             ElseIf tre_Tree.SelectedNode.Parent.Text = "内部" Then
-                                WORK_3 = "2"
+                                strNaigaiCode = "2"
                             ElseIf tre_Tree.SelectedNode.Parent.Text = "内外なし" Then
-                                WORK_3 = ""
+                                strNaigaiCode = ""
                             Else
-                                WORK_3 = "9"
+                                strNaigaiCode = "9"
                             End If
 
                             .Append("SELECT DISTINCT ")
@@ -168,7 +168,7 @@ Partial Public Class frm_SummarySheet
                             .Append(" WHERE 工区区分 = '" & Replace(CText.gco_Ckara(tre_Tree.SelectedNode.Parent.Parent.Parent.Parent.Text), "'", "''") & "' ")
                             .Append(" AND ゾーン区分 = '" & Replace(CText.gco_Ckara(tre_Tree.SelectedNode.Parent.Parent.Parent.Text), "'", "''") & "' ")
                             .Append(" AND 棟区分 = '" & Replace(CText.gco_Ckara(tre_Tree.SelectedNode.Parent.Parent.Text), "'", "''") & "' ")
-                            .Append(" AND iif(内部外部区分コード IS NULL, '', 内部外部区分コード) = '" & WORK_3 & "' ")
+                            .Append(" AND iif(内部外部区分コード IS NULL, '', 内部外部区分コード) = '" & strNaigaiCode & "' ")
 
                             .Append(" AND タイプ区分 = '" & Replace(CText.gco_Ckara(tre_Tree.SelectedNode.Text), "'", "''") & "' ")
 
