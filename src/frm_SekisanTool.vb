@@ -1519,7 +1519,7 @@ Public Class frm_SekisanTool
             With XlsCreator1
                 .OpenBook(strPath, CDef.GetAppPath() & "\エラーリスト.xls")
 
-                .Size(CType(2, ExcelCreator.xlOrientation), 100, System.Drawing.Printing.PaperKind.A3)
+                .Size(ExcelCreator.xlOrientation.xlPortrait, 100, System.Drawing.Printing.PaperKind.A3)
                 .SheetName = "エラーリスト"
                 ' In Excel header codes, &20 sets the font size to 20, &D prints the date, &P the
                 ' page number and &N the number of pages.
@@ -1532,34 +1532,34 @@ Public Class frm_SekisanTool
                 .Cell("A3").Attr.FontPoint = 11
                 .Cell("A3").ColWidth = 6
                 .Cell("A3").Str = "行No."
-                .Cell("A3").Attr.Box(CType(0, ExcelCreator.xlBoxType), CType(33554432, ExcelCreator.xlLineStyle))
+                .Cell("A3").Attr.Box(ExcelCreator.xlBoxType.xlBoxOutline, ExcelCreator.xlLineStyle.xlMedium)
                 .Cell("B3").Attr.FontPoint = 11
                 .Cell("B3").ColWidth = 48
                 .Cell("B3").Str = "エラー内容"
-                .Cell("B3").Attr.Box(CType(0, ExcelCreator.xlBoxType), CType(33554432, ExcelCreator.xlLineStyle))
+                .Cell("B3").Attr.Box(ExcelCreator.xlBoxType.xlBoxOutline, ExcelCreator.xlLineStyle.xlMedium)
 
                 .Cell("C3").Attr.FontPoint = 11
                 .Cell("C3").ColWidth = 75
                 .Cell("C3").Str = "修正内容"
-                .Cell("C3").Attr.Box(CType(0, ExcelCreator.xlBoxType), CType(33554432, ExcelCreator.xlLineStyle))
+                .Cell("C3").Attr.Box(ExcelCreator.xlBoxType.xlBoxOutline, ExcelCreator.xlLineStyle.xlMedium)
                 While rowCnt < spdErrorList_Sheet1.Rows.Count
 
                     ' Pos is zero-based, as Pos(0, …) writing into column A shows. Row index
                     ' rowCnt + 3 is therefore sheet row rowCnt + 4, just below the headings in row
                     ' 3.
                     .Pos(0, rowCnt + 3).Value = spdErrorList_Sheet1.Cells(rowCnt, 0).Value
-                    .Pos(0, rowCnt + 3).Attr.Box(CType(0, ExcelCreator.xlBoxType), CType(16777216, ExcelCreator.xlLineStyle))
+                    .Pos(0, rowCnt + 3).Attr.Box(ExcelCreator.xlBoxType.xlBoxOutline, ExcelCreator.xlLineStyle.xlThin)
 
                     .Pos(1, rowCnt + 3).Str = spdErrorList_Sheet1.Cells(rowCnt, 1).Value
-                    .Pos(1, rowCnt + 3).Attr.Box(CType(0, ExcelCreator.xlBoxType), CType(16777216, ExcelCreator.xlLineStyle))
+                    .Pos(1, rowCnt + 3).Attr.Box(ExcelCreator.xlBoxType.xlBoxOutline, ExcelCreator.xlLineStyle.xlThin)
 
                     .Pos(2, rowCnt + 3).Str = spdErrorList_Sheet1.Cells(rowCnt, 2).Value
-                    .Pos(2, rowCnt + 3).Attr.Box(CType(0, ExcelCreator.xlBoxType), CType(16777216, ExcelCreator.xlLineStyle))
+                    .Pos(2, rowCnt + 3).Attr.Box(ExcelCreator.xlBoxType.xlBoxOutline, ExcelCreator.xlLineStyle.xlThin)
                     rowCnt = rowCnt + 1
                 End While
                 ' Draws a box around the whole data block, columns A to C and row indexes 3 to
                 ' rowCnt + 2. With 5 errors that is sheet rows 4 to 8.
-                .Pos(0, 3, 2, rowCnt + 2).Attr.Box(CType(0, ExcelCreator.xlBoxType), CType(33554432, ExcelCreator.xlLineStyle))
+                .Pos(0, 3, 2, rowCnt + 2).Attr.Box(ExcelCreator.xlBoxType.xlBoxOutline, ExcelCreator.xlLineStyle.xlMedium)
                 .CloseBook(True)
             End With
             ' Offers to open the file only when Excel is registered (COM, so only on Windows).

@@ -109,7 +109,7 @@ Partial Public Class frm_SummarySheet
                 .OpenBook(tFileName, CDef.GetAppPath & "\集計表.xls")
 
                 'セッティング
-                .Size(0, 100, Printing.PaperKind.A3)
+                .Size(xlOrientation.xlLandscape, 100, Printing.PaperKind.A3)
                 .Margin(5, 5, 10, 5, 10, 10)   'マージンの設定
 
                 '各部設定

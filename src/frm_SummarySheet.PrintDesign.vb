@@ -23,10 +23,10 @@ Partial Public Class frm_SummarySheet
                 num = 0
                 Do While num < MaxSheetNo
                     .SheetNo = num
-                    .Pos(8, 3, SheetMaxCol, MaxRow - 1).Attr.LineRight = CType(16777216, xlLineStyle)
-                    .Pos(8, 3, SheetMaxCol, DelRowS).Attr.LineBottom = CType(16777216, xlLineStyle)
-                    .Pos(0, DelRowS - 1, 7, DelRowS - 1).Attr.LineBottom = CType(33554432, xlLineStyle)
-                    .Pos(0, 3, SheetMaxCol, MaxRow - 1).Attr.Box(CType(0, xlBoxType), CType(33554432, xlLineStyle))
+                    .Pos(8, 3, SheetMaxCol, MaxRow - 1).Attr.LineRight = xlLineStyle.xlThin
+                    .Pos(8, 3, SheetMaxCol, DelRowS).Attr.LineBottom = xlLineStyle.xlThin
+                    .Pos(0, DelRowS - 1, 7, DelRowS - 1).Attr.LineBottom = xlLineStyle.xlMedium
+                    .Pos(0, 3, SheetMaxCol, MaxRow - 1).Attr.Box(xlBoxType.xlBoxOutline, xlLineStyle.xlMedium)
                     .Pos(0, 3, SheetMaxCol, MaxRow - 1).Attr.FontPoint = 10
                     '6行目から奇数行に色を塗る。
                     CellRow = 6
@@ -34,7 +34,7 @@ Partial Public Class frm_SummarySheet
                         If CellRow Mod 2 = 0 Then
                             RowCount2 += 1
                         Else
-                            .Pos(0, CellRow, SheetMaxCol, CellRow).Attr.Pattern = CType(134217743, xlPattern)
+                            .Pos(0, CellRow, SheetMaxCol, CellRow).Attr.Pattern = xlPattern.xlPatternGray125
                         End If
                         CellRow += 1
                     Loop
@@ -51,8 +51,8 @@ Partial Public Class frm_SummarySheet
                         RowCount += 1
                     Loop
                     '縦横線【修正】2011/5/20514.合計（下段）横線ジレガード
-                    .Pos(0, 28, SheetMaxCol, 28).Attr.LineBottom = CType(33554432, xlLineStyle)
-                    .Pos(7, 28).Attr.LineRight = CType(33554432, xlLineStyle)
+                    .Pos(0, 28, SheetMaxCol, 28).Attr.LineBottom = xlLineStyle.xlMedium
+                    .Pos(7, 28).Attr.LineRight = xlLineStyle.xlMedium
 
                     ' Same row trimming as in DesignSet, except it keeps row DelRowS and deletes
                     ' one row fewer.
@@ -62,7 +62,7 @@ Partial Public Class frm_SummarySheet
                     num = num + 1
                 Loop
                 .SheetNo = MaxSheetNo
-                .Pos(0, 3, CellCol - 1, MaxRow - 1).Attr.Box(CType(0, xlBoxType), CType(33554432, xlLineStyle))
+                .Pos(0, 3, CellCol - 1, MaxRow - 1).Attr.Box(xlBoxType.xlBoxOutline, xlLineStyle.xlMedium)
                 If num <> 0 Then
                     .ColumnDelete(CellCol, SheetMaxCol - (CellCol - 1))
                 End If
@@ -77,8 +77,8 @@ Partial Public Class frm_SummarySheet
                     RowCount += 1
                 Loop
                 '縦横線【修正】2011/5/20514.合計（下段）横線ジレガード
-                .Pos(0, 28, CellCol - 1, 28).Attr.LineBottom = CType(33554432, xlLineStyle)
-                .Pos(7, 28).Attr.LineRight = CType(33554432, xlLineStyle)
+                .Pos(0, 28, CellCol - 1, 28).Attr.LineBottom = xlLineStyle.xlMedium
+                .Pos(7, 28).Attr.LineRight = xlLineStyle.xlMedium
 
                 If DelRowS < 26 Then
                     .RowDelete(DelRowS + 1, 26 - DelRowS - 1)
@@ -103,14 +103,14 @@ Partial Public Class frm_SummarySheet
                     .SheetNo = SheetCnt
                     ' Pos takes zero-based (column, row, column, row). Column 7 is Excel column H,
                     ' which holds the row labels tested for "小計".
-                    .Pos(8, 3, SheetMaxCol, DelRows).Attr.LineBottom = CType(16777216, xlLineStyle)
-                    .Pos(8, 3, SheetMaxCol, DelRows).Attr.LineRight = CType(16777216, xlLineStyle)
-                    .Pos(0, DelRows - 1, 7, DelRows - 1).Attr.LineBottom = CType(33554432, xlLineStyle)
+                    .Pos(8, 3, SheetMaxCol, DelRows).Attr.LineBottom = xlLineStyle.xlThin
+                    .Pos(8, 3, SheetMaxCol, DelRows).Attr.LineRight = xlLineStyle.xlThin
+                    .Pos(0, DelRows - 1, 7, DelRows - 1).Attr.LineBottom = xlLineStyle.xlMedium
 
                     '縦横線【修正】2011/5/20514.合計（下段）横線ジレガード
-                    .Pos(0, 28, SheetMaxCol, 28).Attr.LineBottom = CType(33554432, xlLineStyle)
-                    .Pos(0, 28, SheetMaxCol, 28).Attr.LineRight = CType(16777216, xlLineStyle)
-                    .Pos(0, 3, SheetMaxCol, MaxRow - 1).Attr.Box(CType(0, xlBoxType), CType(33554432, xlLineStyle))
+                    .Pos(0, 28, SheetMaxCol, 28).Attr.LineBottom = xlLineStyle.xlMedium
+                    .Pos(0, 28, SheetMaxCol, 28).Attr.LineRight = xlLineStyle.xlThin
+                    .Pos(0, 3, SheetMaxCol, MaxRow - 1).Attr.Box(xlBoxType.xlBoxOutline, xlLineStyle.xlMedium)
                     .Pos(0, 3, SheetMaxCol, MaxRow - 1).Attr.FontPoint = 10
                     '6行目から奇数行に色を塗る。
                     CellRow = 6
@@ -120,7 +120,7 @@ Partial Public Class frm_SummarySheet
                         If CellRow Mod 2 = 0 Then
                             RowCount += 1
                         Else
-                            .Pos(0, CellRow, SheetMaxCol, CellRow).Attr.Pattern = CType(134217743, xlPattern)
+                            .Pos(0, CellRow, SheetMaxCol, CellRow).Attr.Pattern = xlPattern.xlPatternGray125
                         End If
                         CellRow += 1
                     Loop
@@ -136,7 +136,7 @@ Partial Public Class frm_SummarySheet
                         End If
                     Next
                     '縦横線【修正】2011/5/20514.合計（下段）横線ジレガード
-                    .Pos(7, 28).Attr.LineRight = CType(33554432, xlLineStyle)
+                    .Pos(7, 28).Attr.LineRight = xlLineStyle.xlMedium
 
                     ' Trims the upper section to end at zero-based row 25. For example, DelRows =
                     ' 20 deletes 6 rows, 20 through 25. This runs last on each sheet because every
@@ -149,8 +149,8 @@ Partial Public Class frm_SummarySheet
                 ' The sheet at index MaxSheetNo is the last one. Only it is cut to the data width,
                 ' using LastShtCol instead of SheetMaxCol.
                 .SheetNo = MaxSheetNo
-                .Pos(0, 28, LastShtCol - 1, 28).Attr.LineRight = CType(16777216, xlLineStyle)
-                .Pos(0, 3, LastShtCol - 1, MaxRow - 1).Attr.Box(CType(0, xlBoxType), CType(33554432, xlLineStyle))
+                .Pos(0, 28, LastShtCol - 1, 28).Attr.LineRight = xlLineStyle.xlThin
+                .Pos(0, 3, LastShtCol - 1, MaxRow - 1).Attr.Box(xlBoxType.xlBoxOutline, xlLineStyle.xlMedium)
                 ' Deletes columns LastShtCol through SheetMaxCol. For example, LastShtCol = 12
                 ' removes 250 - 11 = 239 columns. Borders are drawn first, so they cover only the
                 ' columns that remain.
@@ -168,8 +168,8 @@ Partial Public Class frm_SummarySheet
                     LowRowCount += 1
                 Loop
                 '縦横線【修正】2011/5/20514.合計（下段）横線ジレガード
-                .Pos(0, 28, LastShtCol - 1, 28).Attr.LineBottom = CType(33554432, xlLineStyle)
-                .Pos(7, 28).Attr.LineRight = CType(33554432, xlLineStyle)
+                .Pos(0, 28, LastShtCol - 1, 28).Attr.LineBottom = xlLineStyle.xlMedium
+                .Pos(7, 28).Attr.LineRight = xlLineStyle.xlMedium
 
                 If DelRows + 1 < 26 Then .RowDelete(DelRows, 26 - DelRows)
 

@@ -5,7 +5,7 @@
 ' program's forms call (frm_SekisanTool.btnErrorExl_Click and the frm_SummarySheet.Print*.vb files),
 ' with the meanings those callers give them.
 '
-' Numbers the callers pass, and what they are taken to mean here:
+' Values the callers pass, and what they are taken to mean here:
 ' - Pos(col, row) and Pos(col1, row1, col2, row2) are zero-based, Cell("A3") is an A1 name.
 ' - xlLineStyle keeps a BIFF border line code in its top byte: &H1000000 (16777216) is thin and
 '   &H2000000 (33554432) is medium. The low three bytes are ignored.
