@@ -190,26 +190,25 @@ Partial Public Class frm_SummarySheet
             tSelectNode = tre_Tree.SelectedNode
             With spd_Lower_Sheet1
                 tCnt = 0
-                ' Tree levels 0 to 6 map to whole, section, zone, building, 内外, 種別 and 工区. A
-                ' deeper node writes nothing. With no node selected, reading Level throws, and the
-                ' error goes back to btnPrint_Click, which shows it and saves nothing.
+                ' A node deeper than 階 writes nothing. With no node selected, reading Level throws,
+                ' and the error goes back to btnPrint_Click, which shows it and saves nothing.
                 Select Case tSelectNode.Level
-                    Case 0                  '全体
+                    Case enumTreeLevel.全て
                         OutPutAllData()
-                    Case 1                  '項目
+                    Case enumTreeLevel.工区
 
                         OutPutKoukuData()
 
 
-                    Case 2                  'ゾーン
+                    Case enumTreeLevel.ゾーン
                         OutPutZoneData()
-                    Case 3                  '棟
+                    Case enumTreeLevel.棟
                         OutPutTouData()
-                    Case 4                  '内外
+                    Case enumTreeLevel.内外
                         OutPutNaigaiData()
-                    Case 5                  '種別
+                    Case enumTreeLevel.タイプ
                         OutPutTypeData()
-                    Case 6                  '工区
+                    Case enumTreeLevel.階
                         OutPutStepData()
                 End Select
 

@@ -71,7 +71,7 @@ Partial Public Class frm_SummarySheet
                 ' parent and column 2 = itself.
                 Select Case NODE.Level
 
-                    Case 0
+                    Case enumTreeLevel.全て
 
                         ' This runs before the hit-test check, so it also runs for clicks on the
                         ' expand glyph or blank space.
@@ -88,7 +88,7 @@ Partial Public Class frm_SummarySheet
 
                         SelectKutaiSiage()
 
-                    Case 1
+                    Case enumTreeLevel.工区
                         Call fco_SetTreeView(1)             '20120105              '20110724
 
                         If info.Location = TreeViewHitTestLocations.Label = False Then Exit Sub  '人名等テキスト部分以外クリック時処理を行わない'20120105
@@ -134,7 +134,7 @@ Partial Public Class frm_SummarySheet
 
                         SelectKutaiSiage()
 
-                    Case 2
+                    Case enumTreeLevel.ゾーン
                         Call fco_SetTreeView(1)             '20120105              '20110724
 
                         If info.Location = TreeViewHitTestLocations.Label = False Then Exit Sub  '人名等テキスト部分以外クリック時処理を行わない'20120105
@@ -171,7 +171,7 @@ Partial Public Class frm_SummarySheet
                         SumCal()
                         SelectKutaiSiage()
 
-                    Case 3
+                    Case enumTreeLevel.棟
                         Call fco_SetTreeView(1)             '20120105         '20110724
 
                         If info.Location = TreeViewHitTestLocations.Label = False Then Exit Sub  '人名等テキスト部分以外クリック時処理を行わない'20120105
@@ -209,7 +209,7 @@ Partial Public Class frm_SummarySheet
                         strInfoTime = "棟"
                         Call SyokeiRowNoDisp(strInfoTime)
 
-                    Case 4
+                    Case enumTreeLevel.内外
                         Call fco_SetTreeView(1)             '20120105               '20110724
 
                         If info.Location = TreeViewHitTestLocations.Label = False Then Exit Sub  '人名等テキスト部分以外クリック時処理を行わない'20120105
@@ -245,7 +245,7 @@ Partial Public Class frm_SummarySheet
                         strInfoNaigai = "内外"
                         Call SyokeiRowNoDisp(strInfoNaigai)
 
-                    Case 5
+                    Case enumTreeLevel.タイプ
                         Call fco_SetTreeView(1)             '20120105              '20110724
 
                         If info.Location = TreeViewHitTestLocations.Label = False Then Exit Sub  '人名等テキスト部分以外クリック時処理を行わない'20120105
@@ -284,7 +284,7 @@ Partial Public Class frm_SummarySheet
                         SumCal()    '20130227
 
                         SelectKutaiSiage()
-                    Case 6
+                    Case enumTreeLevel.階
                         Call fco_SetTreeView(1)             '20120105               '20110724
 
                         If info.Location = TreeViewHitTestLocations.Label = False Then Exit Sub  '人名等テキスト部分以外クリック時処理を行わない'20120105
