@@ -1380,9 +1380,9 @@ Public Class frm_ChangeData
             ' Same key layout as item rows, so section headers sort by category and row number
             ' with the items.
             .Write("0001" & String.Format("{0:D4}", Count) & String.Format("{0:D4}", MeiCount) & vbTab)
-            .Write(CStr(3) & vbTab)
+            .Write("3" & vbTab)
             .Write(CStr(MeiCount) & vbTab)
-            .Write(CStr(5) & vbTab)
+            .Write("5" & vbTab)
             ' "80" marks a section header row; item rows use "00", spec rows "01" to "24", and
             ' subtotals "90".
             .Write("80" & vbTab)
@@ -1479,9 +1479,9 @@ Public Class frm_ChangeData
             ' The key is "0001", then the category as 4 digits, then the row as 4 digits. For
             ' example, category 3, row 12 gives "000100030012".
             .Write("0001" & String.Format("{0:D4}", Count) & String.Format("{0:D4}", MeiCount) & vbTab)
-            .Write(CStr(3) & vbTab)
+            .Write("3" & vbTab)
             .Write(CStr(MeiCount) & vbTab)
-            .Write(CStr(5) & vbTab)
+            .Write("5" & vbTab)
             .Write("00" & vbTab)
             ByteCount = frm_SekisanTool.GetByteCount(Hinmei)
             ' With no detail part, a name over 32 bytes is split. Bytes 1 to 32 go into the detail
@@ -1754,16 +1754,16 @@ Public Class frm_ChangeData
                                     ByVal KikakuJ As String, ByVal KikakuG As String)
         With pobj_Writer
             .Write("0001" & String.Format("{0:D4}", Count) & String.Format("{0:D4}", MeiCount) & vbTab)
-            .Write(CStr(3) & vbTab)
+            .Write("3" & vbTab)
             .Write(CStr(MeiCount) & vbTab)
-            .Write(CStr(5) & vbTab)
+            .Write("5" & vbTab)
             ' The spec row number per item, written as 2 digits, takes the place the item row
             ' fills with "00".
             .Write(String.Format("{0:D2}", KikauRowCount) & vbTab)
             .Write(vbTab)
-            .Write(MidB(KikakuJ, 1, CInt(CStr(30) & vbTab)) & vbTab)
+            .Write(MidB(KikakuJ, 1, 30) & vbTab)
             .Write(vbTab)
-            .Write(MidB(KikakuG, 1, CInt(CStr(30) & vbTab)) & vbTab)
+            .Write(MidB(KikakuG, 1, 30) & vbTab)
             .Write(vbTab)
             .Write(vbTab)
             .Write(vbTab)
@@ -1830,9 +1830,9 @@ Public Class frm_ChangeData
     Private Sub CISumCommentRow(ByVal pobj_Writer As System.IO.StreamWriter, ByVal Count As Integer, ByVal MeiCount As Integer, ByVal Naigai As String)
         With pobj_Writer
             .Write("0001" & String.Format("{0:D4}", Count) & String.Format("{0:D4}", MeiCount) & vbTab)
-            .Write(CStr(3) & vbTab)
+            .Write("3" & vbTab)
             .Write(CStr(MeiCount) & vbTab)
-            .Write(CStr(5) & vbTab)
+            .Write("5" & vbTab)
             ' "90" marks the section subtotal row in the cim file.
             .Write("90" & vbTab)
             If Naigai = 1 Then

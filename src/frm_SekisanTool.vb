@@ -1446,7 +1446,7 @@ Public Class frm_SekisanTool
         Dim TextTarget As String
         Try
             If target = "" Then
-                target = CStr(0)
+                target = "0"
             End If
             TextTarget = target.Trim
 

@@ -136,7 +136,7 @@ Partial Public Class frm_SummarySheet
                                         End If
                                         ' "F" without a precision uses the current culture's
                                         ' default number of decimal digits.
-                                        .Cells(subRow, x + 9).Value = CDbl(resultAdd).ToString("F")
+                                        .Cells(subRow, x + 9).Value = resultAdd.ToString("F")
                                     Else
                                         resultAdd = Int(resultAdd * iHanni + 0.5) / iHanni
                                         Dim dResult As Double = Math.Round(resultAdd, 3)
@@ -145,7 +145,7 @@ Partial Public Class frm_SummarySheet
                                             SesangoukeiAdd = ""
                                         End If
                                         If SesangoukeiAdd <> "" Then
-                                            .Cells(subRow, x + 9).Value = CDbl(resultAdd).ToString("F")
+                                            .Cells(subRow, x + 9).Value = resultAdd.ToString("F")
                                         End If
                                         .Cells(subRow, x + 9).HorizontalAlignment = FarPoint.Win.Spread.CellHorizontalAlignment.Right
                                         .Cells(subRow, x + 9).VerticalAlignment = FarPoint.Win.Spread.CellVerticalAlignment.Center
@@ -169,7 +169,7 @@ Partial Public Class frm_SummarySheet
                                         resultAdd = Int(resultAdd * iHanni + 0.5) / iHanni
 
                                         ' Records of one room that differ in quantity add up in its cell.
-                                        .Cells(subRow, x + 9).Value = CDbl(resultAdd + CText.gco_CDecZero(.Cells(subRow, x + 9).Value)).ToString("F")
+                                        .Cells(subRow, x + 9).Value = (resultAdd + CText.gco_CDecZero(.Cells(subRow, x + 9).Value)).ToString("F")
                                         .Cells(subRow, x + 9).HorizontalAlignment = FarPoint.Win.Spread.CellHorizontalAlignment.Right
                                         .Cells(subRow, x + 9).VerticalAlignment = FarPoint.Win.Spread.CellVerticalAlignment.Center
                                     End If
@@ -192,7 +192,7 @@ Partial Public Class frm_SummarySheet
                         End While
                         auxAdd = Int(auxAdd * iHanni + 0.5) / iHanni
                         ' The total goes to the last row, also when no record was read.
-                        .Cells(.RowCount - 1, x + 9).Value = CDbl(auxAdd).ToString("F")
+                        .Cells(.RowCount - 1, x + 9).Value = auxAdd.ToString("F")
                         .Cells(.RowCount - 1, x + 9).HorizontalAlignment = FarPoint.Win.Spread.CellHorizontalAlignment.Right
                         .Cells(.RowCount - 1, x + 9).VerticalAlignment = FarPoint.Win.Spread.CellVerticalAlignment.Center
                     End With

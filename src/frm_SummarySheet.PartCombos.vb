@@ -60,7 +60,7 @@ Partial Public Class frm_SummarySheet
                 ' The category decides the list. Yane through SonotaSiage fill cmb_SiKbn, Kiso
                 ' through KSonota fill cmb_KuKbn, and any row with 躯体仕上コード 9 goes to cmb_Sonota
                 ' instead. A category that matches no Case adds nothing, as there is no Case Else.
-                Select Case CText.gco_Ckara((d_Reader("集計部位コード")))
+                Select Case CText.gco_Ckara(d_Reader("集計部位コード"))
                     Case Yane
                         ' Inner/outer code "1" adds the suffix "(外部)", "2" adds "(内部)", and any
                         ' other value gives the bare name. For example, a row of Kabe, "2", 1 adds

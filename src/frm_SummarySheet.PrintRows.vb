@@ -231,7 +231,7 @@ Partial Public Class frm_SummarySheet
                 .Pos(4, MaxRow).Attr.LineRight = xlLineStyle.xlThin
                 .Pos(4, MaxRow).Attr.LineBottom = xlLineStyle.xlThin
 
-                If IsNumeric((spd_Lower_Sheet1.Cells(LowRowCount, 5).Value)) Then
+                If IsNumeric(spd_Lower_Sheet1.Cells(LowRowCount, 5).Value) Then
                     ' IsNumeric accepts decimals, so the value is read as a Double.
                     .Pos(5, MaxRow).Value = Double.Parse(CStr(spd_Lower_Sheet1.Cells(LowRowCount, 5).Value))
                     .Pos(5, MaxRow).Attr.LineRight = xlLineStyle.xlThin
@@ -241,7 +241,7 @@ Partial Public Class frm_SummarySheet
                     .Pos(5, MaxRow).Attr.LineRight = xlLineStyle.xlThin
                     .Pos(5, MaxRow).Attr.LineBottom = xlLineStyle.xlThin
                 End If
-                If IsNumeric((spd_Lower_Sheet1.Cells(LowRowCount, 6).Value)) Then
+                If IsNumeric(spd_Lower_Sheet1.Cells(LowRowCount, 6).Value) Then
                     .Pos(6, MaxRow).Value = Double.Parse(CStr(spd_Lower_Sheet1.Cells(LowRowCount, 6).Value))
                     .Pos(6, MaxRow).Attr.LineRight = xlLineStyle.xlThin
                     .Pos(6, MaxRow).Attr.LineBottom = xlLineStyle.xlThin

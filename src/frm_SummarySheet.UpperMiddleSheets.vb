@@ -297,7 +297,7 @@ Partial Public Class frm_SummarySheet
                     Com = New OleDb.OleDbCommand(strSQL.ToString(), m_DataConnection)
                     ' OleDb binds parameters by position, not by name, so this value fills the
                     ' single ? in the WHERE clause.
-                    Com.Parameters.AddWithValue("@合成名称コード", SyukeiBui(0).ToString)
+                    Com.Parameters.AddWithValue("@合成名称コード", SyukeiBui(0))
 
                     'SQL実行
                     If IsNothing(Data) = False Then Data.Close()
