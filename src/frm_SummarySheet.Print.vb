@@ -227,7 +227,6 @@ Partial Public Class frm_SummarySheet
     '　　　 :2022/07/27 統合Ver1.00作成
     '********************************************************************************
     Private Sub OutPutAllData()
-        Dim tColMax As Integer  '最大列数
         Dim tSyoukei As Integer = 1 '小計位置集計
 
         Dim tBuiCol As Integer = 0 '建築項目列位置

@@ -7,32 +7,10 @@ Partial Public Class frm_SummarySheet
     ''' then the column totals are recomputed.
     ''' </summary>
     Private Sub tre_Tree_NodeMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs) '20110711
-        Dim vntValue As Object
-        Dim strValue, strKekka, strKekka_Kai, strBuf As String
-        Dim intRowNo, intColNo, intSumCol As Integer
+        Dim intRowNo, intColNo As Integer
         Dim intNum As Integer = 0
-        Dim IntRet As Integer
-        Dim IntI As Integer
-        Dim IntWidth As Integer
-        Dim dblWidth As Double
-        Dim IntCol() As Integer
-        Dim intRow As Integer
         Dim blnFlg As Boolean = False
         Dim blnFlg_syokei As Boolean = False
-        Dim intTotal As Integer
-        Dim intKeta As Integer
-        Dim IntJ As Integer
-        Dim IntZeroCnt As Integer
-        Dim IntZeroCntCnt As Integer
-        Dim strZeroFlg As String
-        Dim strColLetter As String
-        Dim nodNode As TreeNode '20121219
-        Dim strInfoBldg As String
-        Dim strInfoZone As String
-        Dim strInfoFloor As String
-        Dim strInfoTime As String
-        Dim strInfoKai As String
-        Dim strInfoNaigai As String
 
         '再度ツリーをクリックできないようにする
         RemoveHandler tre_Tree.NodeMouseClick, AddressOf tre_Tree_NodeMouseClick '20110711
@@ -45,11 +23,8 @@ Partial Public Class frm_SummarySheet
         '3.C3選択モードの取り消し                                       '20110711
         With tre_Tree                                                   '20110711
             NODE = .SelectedNode                                        ''変更前選択していたNode退避'20110711
-            strInfoNaigai = ""
             intRowNo = 0
             intColNo = 0
-            strInfoBldg = ""
-            strInfoZone = ""
             '本マウスクリック処理
             .SelectedNode = e.Node                                      'C1クリックした場所を選択する'20110711
             ' From here on, NODE is the clicked node, because it was made the selection just
@@ -127,8 +102,7 @@ Partial Public Class frm_SummarySheet
                             End If
                         Next
 
-                        strInfoZone = "工区"
-                        Call SyokeiRowNoDisp(strInfoZone)
+                        Call SyokeiRowNoDisp("工区")
 
                         SumCal()
 
@@ -165,8 +139,7 @@ Partial Public Class frm_SummarySheet
                             End If
                         Next
 
-                        strInfoBldg = "ゾーン"
-                        Call SyokeiRowNoDisp(strInfoBldg)
+                        Call SyokeiRowNoDisp("ゾーン")
 
                         SumCal()
                         SelectKutaiSiage()
@@ -206,8 +179,7 @@ Partial Public Class frm_SummarySheet
 
                         SumCal()
                         SelectKutaiSiage()
-                        strInfoTime = "棟"
-                        Call SyokeiRowNoDisp(strInfoTime)
+                        Call SyokeiRowNoDisp("棟")
 
                     Case enumTreeLevel.内外
                         Call fco_SetTreeView(1)             '20120105               '20110724
@@ -242,8 +214,7 @@ Partial Public Class frm_SummarySheet
 
                         SumCal()
                         SelectKutaiSiage()
-                        strInfoNaigai = "内外"
-                        Call SyokeiRowNoDisp(strInfoNaigai)
+                        Call SyokeiRowNoDisp("内外")
 
                     Case enumTreeLevel.タイプ
                         Call fco_SetTreeView(1)             '20120105              '20110724
@@ -278,8 +249,7 @@ Partial Public Class frm_SummarySheet
                             End If
                         Next
 
-                        strInfoTime = "タイプ"
-                        Call SyokeiRowNoDisp(strInfoTime)
+                        Call SyokeiRowNoDisp("タイプ")
 
                         SumCal()    '20130227
 
@@ -319,8 +289,7 @@ Partial Public Class frm_SummarySheet
                                 If .Cells(intRowNo + 1, 7).Value Like "*小計" = False Then blnFlg = False
                             End If
                         Next
-                        strInfoKai = "階"
-                        Call SyokeiRowNoDisp(strInfoKai)
+                        Call SyokeiRowNoDisp("階")
 
                         SumCal()
 
@@ -347,9 +316,7 @@ Partial Public Class frm_SummarySheet
     ''' </summary>
     Private Sub SumCal()
         '総計(合計)行の方に数量を表示(仮置き）
-        Dim strValue As String
         Dim intColNo As Integer = 9         '20110525 C3配置変更
-        Dim strMsg As String
         Dim intRowNo As Integer = 0
         Dim fltValue As Double = 0
         Dim strHyojiValue As String = ""
