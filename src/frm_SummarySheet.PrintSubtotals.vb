@@ -25,7 +25,6 @@ Partial Public Class frm_SummarySheet
 	''' row, and the start row of that level's next group is written back into it.
 	''' </summary>
 	Private Sub OutPutSyoukeiSelect(ByVal CellCol As Integer, ByVal MaxRow As Integer, ByVal LowRowCount As Integer, ByRef StartTotalKouku As Integer, ByRef StartTotalZone As Integer, ByRef StartTotalTou As Integer, ByRef StartTotalNaigai As Integer, ByRef StartTotalType As Integer, ByRef StartTotalStep As Integer, ByVal LastSheetCol As Integer, ByVal LowcolCount As Integer)
-		Dim Cell As ExcelCreator.XlsCreator
 		Dim CellPos As String = ""
 		Dim LowerCol As Integer = 8
 		Dim colpage As Integer = 0
@@ -35,222 +34,222 @@ Partial Public Class frm_SummarySheet
 
 		Try
 
-			Cell = XlsCreator1
-			' Every call starts on sheet 0. colpage counts sheets.
-			Cell.SheetNo = colpage
-			If spd_Lower_Sheet1.Cells(LowRowCount, 8).Value = "工区" Then
-				' LowerCol moves on only for a spreadsheet column that OutRoomInfo writes: one whose
-				' last row (合計) is not "0".
-				While LowcolCount + 9 < spd_Lower_Sheet1.Columns.Count
-					If spd_Lower_Sheet1.Cells(Ilen - 1, LowcolCount + 9).Value <> "0" Then
-						' Each newly started sheet gets a HeyaNM call before any formula is written to
-						' it.
-						If Not LowerCol <= SheetMaxCol Then
-							colpage = colpage + 1
-							Cell.SheetNo = colpage
-							Call HeyaNM(MaxRow, LowRowCount)
-							LowerCol = 8
-							SumCount = SumCount + 1
+			With XlsCreator1
+				' Every call starts on sheet 0. colpage counts sheets.
+				.SheetNo = colpage
+				If spd_Lower_Sheet1.Cells(LowRowCount, 8).Value = "工区" Then
+					' LowerCol moves on only for a spreadsheet column that OutRoomInfo writes: one whose
+					' last row (合計) is not "0".
+					While LowcolCount + 9 < spd_Lower_Sheet1.Columns.Count
+						If spd_Lower_Sheet1.Cells(Ilen - 1, LowcolCount + 9).Value <> "0" Then
+							' Each newly started sheet gets a HeyaNM call before any formula is written to
+							' it.
+							If Not LowerCol <= SheetMaxCol Then
+								colpage = colpage + 1
+								.SheetNo = colpage
+								Call HeyaNM(MaxRow, LowRowCount)
+								LowerCol = 8
+								SumCount = SumCount + 1
+							End If
+							CellPos = number2alphabet(LowerCol + 1)
+
+							' Columns whose cell in the subtotal row is empty get no formula.
+							If spd_Lower_Sheet1.Cells(LowRowCount, LowcolCount + 9).Value <> "" Then
+								' SUBTOTAL(9, ...) sums the range but skips other SUBTOTAL cells in it, so
+								' lower-level subtotals inside the range are not counted twice.
+								Call .Pos(LowerCol, MaxRow).Func("=subtotal(9," & CellPos & StartTotalKouku & ":" & CellPos & MaxRow & ")", "")
+							End If
+
+							LowerCol = LowerCol + 1
 						End If
-						CellPos = number2alphabet(LowerCol + 1)
+						LowcolCount = LowcolCount + 1
+					End While
 
-						' Columns whose cell in the subtotal row is empty get no formula.
-						If spd_Lower_Sheet1.Cells(LowRowCount, LowcolCount + 9).Value <> "" Then
-							' SUBTOTAL(9, ...) sums the range but skips other SUBTOTAL cells in it, so
-							' lower-level subtotals inside the range are not counted twice.
-							Call Cell.Pos(LowerCol, MaxRow).Func("=subtotal(9," & CellPos & StartTotalKouku & ":" & CellPos & MaxRow & ")", "")
+
+					' Skips the 小計 rows that directly follow. With MaxRow 40 and no 小計 row after it,
+					' the new start is 42, and each further 小計 row adds one. If only 小計 rows remain,
+					' the start row is left unchanged.
+					While LowRowCount + 1 < spd_Lower_Sheet1.RowCount
+						' This matches any label ending in 小計.
+						If spd_Lower_Sheet1.Cells(LowRowCount + 1, 7).Value Like "*小計" = False Then
+							StartTotalKouku = MaxRow + RowCountStart
+							Exit While
 						End If
+						LowRowCount = LowRowCount + 1
+						RowCountStart = RowCountStart + 1
+					End While
 
-						LowerCol = LowerCol + 1
-					End If
-					LowcolCount = LowcolCount + 1
-				End While
+				ElseIf spd_Lower_Sheet1.Cells(LowRowCount, 8).Value = "ゾーン" Then
+					While LowcolCount + 9 < spd_Lower_Sheet1.Columns.Count
+						If spd_Lower_Sheet1.Cells(Ilen - 1, LowcolCount + 9).Value <> "0" Then
+							If Not LowerCol <= SheetMaxCol Then
+								colpage = colpage + 1
+								.SheetNo = colpage
+								Call HeyaNM(MaxRow, LowRowCount)
+								LowerCol = 8
+								SumCount = SumCount + 1
+							End If
+							CellPos = number2alphabet(LowerCol + 1)
 
+							If spd_Lower_Sheet1.Cells(LowRowCount, LowcolCount + 9).Value <> "" Then
+								Call .Pos(LowerCol, MaxRow).Func("=subtotal(9," & CellPos & StartTotalZone & ":" & CellPos & MaxRow & ")", "")
+							End If
 
-				' Skips the 小計 rows that directly follow. With MaxRow 40 and no 小計 row after it,
-				' the new start is 42, and each further 小計 row adds one. If only 小計 rows remain,
-				' the start row is left unchanged.
-				While LowRowCount + 1 < spd_Lower_Sheet1.RowCount
-					' This matches any label ending in 小計.
-					If spd_Lower_Sheet1.Cells(LowRowCount + 1, 7).Value Like "*小計" = False Then
-						StartTotalKouku = MaxRow + RowCountStart
-						Exit While
-					End If
-					LowRowCount = LowRowCount + 1
-					RowCountStart = RowCountStart + 1
-				End While
-
-			ElseIf spd_Lower_Sheet1.Cells(LowRowCount, 8).Value = "ゾーン" Then
-				While LowcolCount + 9 < spd_Lower_Sheet1.Columns.Count
-					If spd_Lower_Sheet1.Cells(Ilen - 1, LowcolCount + 9).Value <> "0" Then
-						If Not LowerCol <= SheetMaxCol Then
-							colpage = colpage + 1
-							Cell.SheetNo = colpage
-							Call HeyaNM(MaxRow, LowRowCount)
-							LowerCol = 8
-							SumCount = SumCount + 1
+							LowerCol = LowerCol + 1
 						End If
-						CellPos = number2alphabet(LowerCol + 1)
+						LowcolCount = LowcolCount + 1
+					End While
 
-						If spd_Lower_Sheet1.Cells(LowRowCount, LowcolCount + 9).Value <> "" Then
-							Call Cell.Pos(LowerCol, MaxRow).Func("=subtotal(9," & CellPos & StartTotalZone & ":" & CellPos & MaxRow & ")", "")
+					While LowRowCount + 1 < spd_Lower_Sheet1.RowCount
+						If spd_Lower_Sheet1.Cells(LowRowCount + 1, 7).Value Like "*小計" = False Then
+							StartTotalZone = MaxRow + RowCountStart
+							Exit While
 						End If
+						LowRowCount = LowRowCount + 1
+						RowCountStart = RowCountStart + 1
+					End While
 
-						LowerCol = LowerCol + 1
-					End If
-					LowcolCount = LowcolCount + 1
-				End While
+				ElseIf spd_Lower_Sheet1.Cells(LowRowCount, 8).Value = "棟" Then
+					While LowcolCount + 9 < spd_Lower_Sheet1.Columns.Count
+						If spd_Lower_Sheet1.Cells(Ilen - 1, LowcolCount + 9).Value <> "0" Then
+							If Not LowerCol <= SheetMaxCol Then
+								colpage = colpage + 1
+								.SheetNo = colpage
+								Call HeyaNM(MaxRow, LowRowCount)
+								LowerCol = 8
+								SumCount = SumCount + 1
+							End If
+							CellPos = number2alphabet(LowerCol + 1)
 
-				While LowRowCount + 1 < spd_Lower_Sheet1.RowCount
-					If spd_Lower_Sheet1.Cells(LowRowCount + 1, 7).Value Like "*小計" = False Then
-						StartTotalZone = MaxRow + RowCountStart
-						Exit While
-					End If
-					LowRowCount = LowRowCount + 1
-					RowCountStart = RowCountStart + 1
-				End While
+							If spd_Lower_Sheet1.Cells(LowRowCount, LowcolCount + 9).Value <> "" Then
+								Call .Pos(LowerCol, MaxRow).Func("=subtotal(9," & CellPos & StartTotalTou & ":" & CellPos & MaxRow & ")", "")
+							End If
 
-			ElseIf spd_Lower_Sheet1.Cells(LowRowCount, 8).Value = "棟" Then
-				While LowcolCount + 9 < spd_Lower_Sheet1.Columns.Count
-					If spd_Lower_Sheet1.Cells(Ilen - 1, LowcolCount + 9).Value <> "0" Then
-						If Not LowerCol <= SheetMaxCol Then
-							colpage = colpage + 1
-							Cell.SheetNo = colpage
-							Call HeyaNM(MaxRow, LowRowCount)
-							LowerCol = 8
-							SumCount = SumCount + 1
+							LowerCol = LowerCol + 1
 						End If
-						CellPos = number2alphabet(LowerCol + 1)
-
-						If spd_Lower_Sheet1.Cells(LowRowCount, LowcolCount + 9).Value <> "" Then
-							Call Cell.Pos(LowerCol, MaxRow).Func("=subtotal(9," & CellPos & StartTotalTou & ":" & CellPos & MaxRow & ")", "")
+						LowcolCount = LowcolCount + 1
+					End While
+					While LowRowCount + 1 < spd_Lower_Sheet1.RowCount
+						If spd_Lower_Sheet1.Cells(LowRowCount + 1, 7).Value Like "*小計" = False Then
+							StartTotalTou = MaxRow + RowCountStart
+							Exit While
 						End If
+						LowRowCount = LowRowCount + 1
+						RowCountStart = RowCountStart + 1
+					End While
 
-						LowerCol = LowerCol + 1
-					End If
-					LowcolCount = LowcolCount + 1
-				End While
-				While LowRowCount + 1 < spd_Lower_Sheet1.RowCount
-					If spd_Lower_Sheet1.Cells(LowRowCount + 1, 7).Value Like "*小計" = False Then
-						StartTotalTou = MaxRow + RowCountStart
-						Exit While
-					End If
-					LowRowCount = LowRowCount + 1
-					RowCountStart = RowCountStart + 1
-				End While
+				ElseIf spd_Lower_Sheet1.Cells(LowRowCount, 8).Value = "内外" Then
+					While LowcolCount + 9 < spd_Lower_Sheet1.Columns.Count
+						If spd_Lower_Sheet1.Cells(Ilen - 1, LowcolCount + 9).Value <> "0" Then
+							If Not LowerCol <= SheetMaxCol Then
+								colpage = colpage + 1
+								.SheetNo = colpage
+								Call HeyaNM(MaxRow, LowRowCount)
+								LowerCol = 8
+								SumCount = SumCount + 1
+							End If
+							CellPos = number2alphabet(LowerCol + 1)
 
-			ElseIf spd_Lower_Sheet1.Cells(LowRowCount, 8).Value = "内外" Then
-				While LowcolCount + 9 < spd_Lower_Sheet1.Columns.Count
-					If spd_Lower_Sheet1.Cells(Ilen - 1, LowcolCount + 9).Value <> "0" Then
-						If Not LowerCol <= SheetMaxCol Then
-							colpage = colpage + 1
-							Cell.SheetNo = colpage
-							Call HeyaNM(MaxRow, LowRowCount)
-							LowerCol = 8
-							SumCount = SumCount + 1
+							If spd_Lower_Sheet1.Cells(LowRowCount, LowcolCount + 9).Value <> "" Then
+								Call .Pos(LowerCol, MaxRow).Func("=subtotal(9," & CellPos & StartTotalNaigai & ":" & CellPos & MaxRow & ")", "")
+							End If
+
+							LowerCol = LowerCol + 1
 						End If
-						CellPos = number2alphabet(LowerCol + 1)
-
-						If spd_Lower_Sheet1.Cells(LowRowCount, LowcolCount + 9).Value <> "" Then
-							Call Cell.Pos(LowerCol, MaxRow).Func("=subtotal(9," & CellPos & StartTotalNaigai & ":" & CellPos & MaxRow & ")", "")
+						LowcolCount = LowcolCount + 1
+					End While
+					While LowRowCount + 1 < spd_Lower_Sheet1.RowCount
+						If spd_Lower_Sheet1.Cells(LowRowCount + 1, 7).Value Like "*小計" = False Then
+							StartTotalNaigai = MaxRow + RowCountStart
+							Exit While
 						End If
+						LowRowCount = LowRowCount + 1
+						RowCountStart = RowCountStart + 1
+					End While
 
-						LowerCol = LowerCol + 1
-					End If
-					LowcolCount = LowcolCount + 1
-				End While
-				While LowRowCount + 1 < spd_Lower_Sheet1.RowCount
-					If spd_Lower_Sheet1.Cells(LowRowCount + 1, 7).Value Like "*小計" = False Then
-						StartTotalNaigai = MaxRow + RowCountStart
-						Exit While
-					End If
-					LowRowCount = LowRowCount + 1
-					RowCountStart = RowCountStart + 1
-				End While
+				ElseIf spd_Lower_Sheet1.Cells(LowRowCount, 8).Value = "タイプ" Then
+					While LowcolCount + 9 < spd_Lower_Sheet1.Columns.Count
+						If spd_Lower_Sheet1.Cells(Ilen - 1, LowcolCount + 9).Value <> "0" Then
+							If Not LowerCol <= SheetMaxCol Then
+								colpage = colpage + 1
+								.SheetNo = colpage
+								Call HeyaNM(MaxRow, LowRowCount)
+								LowerCol = 8
+								SumCount = SumCount + 1
+							End If
+							CellPos = number2alphabet(LowerCol + 1)
 
-			ElseIf spd_Lower_Sheet1.Cells(LowRowCount, 8).Value = "タイプ" Then
-				While LowcolCount + 9 < spd_Lower_Sheet1.Columns.Count
-					If spd_Lower_Sheet1.Cells(Ilen - 1, LowcolCount + 9).Value <> "0" Then
-						If Not LowerCol <= SheetMaxCol Then
-							colpage = colpage + 1
-							Cell.SheetNo = colpage
-							Call HeyaNM(MaxRow, LowRowCount)
-							LowerCol = 8
-							SumCount = SumCount + 1
+							If spd_Lower_Sheet1.Cells(LowRowCount, LowcolCount + 9).Value <> "" Then
+								Call .Pos(LowerCol, MaxRow).Func("=subtotal(9," & CellPos & StartTotalType & ":" & CellPos & MaxRow & ")", "")
+							End If
+
+							LowerCol = LowerCol + 1
 						End If
-						CellPos = number2alphabet(LowerCol + 1)
-
-						If spd_Lower_Sheet1.Cells(LowRowCount, LowcolCount + 9).Value <> "" Then
-							Call Cell.Pos(LowerCol, MaxRow).Func("=subtotal(9," & CellPos & StartTotalType & ":" & CellPos & MaxRow & ")", "")
+						LowcolCount = LowcolCount + 1
+					End While
+					While LowRowCount + 1 < spd_Lower_Sheet1.RowCount
+						If spd_Lower_Sheet1.Cells(LowRowCount + 1, 7).Value Like "*小計" = False Then
+							StartTotalType = MaxRow + RowCountStart
+							Exit While
 						End If
+						LowRowCount = LowRowCount + 1
+						RowCountStart = RowCountStart + 1
+					End While
 
-						LowerCol = LowerCol + 1
-					End If
-					LowcolCount = LowcolCount + 1
-				End While
-				While LowRowCount + 1 < spd_Lower_Sheet1.RowCount
-					If spd_Lower_Sheet1.Cells(LowRowCount + 1, 7).Value Like "*小計" = False Then
-						StartTotalType = MaxRow + RowCountStart
-						Exit While
-					End If
-					LowRowCount = LowRowCount + 1
-					RowCountStart = RowCountStart + 1
-				End While
-
-			ElseIf spd_Lower_Sheet1.Cells(LowRowCount, 8).Value = "階" Then
-				While LowcolCount + 9 < spd_Lower_Sheet1.Columns.Count
-					If spd_Lower_Sheet1.Cells(Ilen - 1, LowcolCount + 9).Value <> "0" Then
-						If Not LowerCol <= SheetMaxCol Then
-							colpage = colpage + 1
-							Cell.SheetNo = colpage
-							Call HeyaNM(MaxRow, LowRowCount)
-							LowerCol = 8
-							SumCount = SumCount + 1
+				ElseIf spd_Lower_Sheet1.Cells(LowRowCount, 8).Value = "階" Then
+					While LowcolCount + 9 < spd_Lower_Sheet1.Columns.Count
+						If spd_Lower_Sheet1.Cells(Ilen - 1, LowcolCount + 9).Value <> "0" Then
+							If Not LowerCol <= SheetMaxCol Then
+								colpage = colpage + 1
+								.SheetNo = colpage
+								Call HeyaNM(MaxRow, LowRowCount)
+								LowerCol = 8
+								SumCount = SumCount + 1
+							End If
+							CellPos = number2alphabet(LowerCol + 1)
+							If spd_Lower_Sheet1.Cells(LowRowCount, LowcolCount + 9).Value <> "" Then
+								Call .Pos(LowerCol, MaxRow).Func("=subtotal(9," & CellPos & StartTotalStep & ":" & CellPos & MaxRow & ")", "")
+							End If
+							LowerCol = LowerCol + 1
 						End If
-						CellPos = number2alphabet(LowerCol + 1)
-						If spd_Lower_Sheet1.Cells(LowRowCount, LowcolCount + 9).Value <> "" Then
-							Call Cell.Pos(LowerCol, MaxRow).Func("=subtotal(9," & CellPos & StartTotalStep & ":" & CellPos & MaxRow & ")", "")
+						LowcolCount = LowcolCount + 1
+					End While
+
+					While LowRowCount + 1 < spd_Lower_Sheet1.RowCount
+						If spd_Lower_Sheet1.Cells(LowRowCount + 1, 7).Value Like "*小計" = False Then
+							StartTotalStep = MaxRow + RowCountStart
+							Exit While
 						End If
-						LowerCol = LowerCol + 1
-					End If
-					LowcolCount = LowcolCount + 1
-				End While
+						LowRowCount = LowRowCount + 1
+						RowCountStart = RowCountStart + 1
+					End While
+				End If
 
-				While LowRowCount + 1 < spd_Lower_Sheet1.RowCount
-					If spd_Lower_Sheet1.Cells(LowRowCount + 1, 7).Value Like "*小計" = False Then
-						StartTotalStep = MaxRow + RowCountStart
-						Exit While
-					End If
-					LowRowCount = LowRowCount + 1
-					RowCountStart = RowCountStart + 1
-				End While
-			End If
+				' The grand total is keyed on column 7, not column 8. It is checked on LowRowCount
+				' after any 小計 rows have been skipped.
+				If spd_Lower_Sheet1.Cells(LowRowCount, 7).Value = "合計" Then
+					While LowcolCount + 9 < spd_Lower_Sheet1.Columns.Count
+						If spd_Lower_Sheet1.Cells(Ilen - 1, LowcolCount + 9).Value <> "0" Then
+							If Not LowerCol <= SheetMaxCol Then
+								colpage = colpage + 1
+								.SheetNo = colpage
+								Call HeyaNM(MaxRow, LowRowCount)
+								LowerCol = 8
+								SumCount = SumCount + 1
+							End If
 
-			' The grand total is keyed on column 7, not column 8. It is checked on LowRowCount
-			' after any 小計 rows have been skipped.
-			If spd_Lower_Sheet1.Cells(LowRowCount, 7).Value = "合計" Then
-				While LowcolCount + 9 < spd_Lower_Sheet1.Columns.Count
-					If spd_Lower_Sheet1.Cells(Ilen - 1, LowcolCount + 9).Value <> "0" Then
-						If Not LowerCol <= SheetMaxCol Then
-							colpage = colpage + 1
-							Cell.SheetNo = colpage
-							Call HeyaNM(MaxRow, LowRowCount)
-							LowerCol = 8
-							SumCount = SumCount + 1
+							CellPos = number2alphabet(LowerCol + 1)
+
+							' Every grand-total range starts at Excel row 30 and is written even where the
+							' spreadsheet cell is empty.
+							Call .Pos(LowerCol, MaxRow).Func("=subtotal(9," & CellPos & 30 & ":" & CellPos & MaxRow & ")", "")
+
+							LowerCol = LowerCol + 1
 						End If
-
-						CellPos = number2alphabet(LowerCol + 1)
-
-						' Every grand-total range starts at Excel row 30 and is written even where the
-						' spreadsheet cell is empty.
-						Call Cell.Pos(LowerCol, MaxRow).Func("=subtotal(9," & CellPos & 30 & ":" & CellPos & MaxRow & ")", "")
-
-						LowerCol = LowerCol + 1
-					End If
-					LowcolCount = LowcolCount + 1
-				End While
-			End If
-			Cell = Nothing
+						LowcolCount = LowcolCount + 1
+					End While
+				End If
+			End With
 		Catch obug As Exception
 			' Errors are shown in a message box and are not passed on to the caller.
 			MsgBox(obug.Message, vbCritical)
