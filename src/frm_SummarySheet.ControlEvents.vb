@@ -2,16 +2,11 @@ Imports FarPoint.Win.Spread
 Imports FarPoint.Win.Spread.Model
 Imports FarPoint.Win.Spread.CellType
 Imports FarPoint.CalcEngine.CalcEngineDefinition
-Imports FarPoint.Win.Spread.CellTypes
 Imports System.Data.SqlClient
 Imports ExcelCreator
 
 Partial Public Class frm_SummarySheet
     Inherits System.Windows.Forms.Form
-
-    ' 躯体仕上区分
-
-    ' 列数カウンタ
 
 #Region " イベント処理 "
 

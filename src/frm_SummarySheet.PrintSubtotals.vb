@@ -8,16 +8,6 @@ Partial Public Class frm_SummarySheet
 	Inherits System.Windows.Forms.Form
 
 
-#Region "コントロール"
-#Region "XlsCreator1"
-
-#End Region
-
-
-
-#End Region
-
-
 #Region "Private Sub OutPutSyoukeiSelect"
 	''' <summary>
 	''' Writes the SUBTOTAL formulas for the Excel row MaxRow. The level comes from the label in
