@@ -234,7 +234,6 @@ Public Class frm_SekisanTool
             ' Old errors are removed so that ErrRowCount, starting at 0, matches row 0 of the
             ' list.
             spdErrorList_Sheet1.Rows().Clear()
-            Dim StrTaisyou As String = " f "
             'スプレッドデータエラーチェック
 
             While RowCount < IntSekisanSpdRows
@@ -971,8 +970,7 @@ Public Class frm_SekisanTool
     ''' </summary>
     Private Function IsBubunCheck(Bubun As String, ErrRowCount As Integer, i As Integer) As Boolean
         Try
-            Dim BubunCode As String = Bubun
-            Select Case BubunCode
+            Select Case Bubun
                 Case ""
                     Return True
                 Case 1000
@@ -1004,7 +1002,7 @@ Public Class frm_SekisanTool
             End Select
             spdErrorList_Sheet1.Rows.Add(ErrRowCount, 1)
             spdErrorList_Sheet1.Cells(ErrRowCount, 0).Value = i + 1
-            spdErrorList_Sheet1.Cells(ErrRowCount, 1).Value = BubunCode & "は無効な部分別コードです"
+            spdErrorList_Sheet1.Cells(ErrRowCount, 1).Value = Bubun & "は無効な部分別コードです"
             spdErrorList_Sheet1.Cells(ErrRowCount, 2).Value = "部分別コード：指定された部分別コードを入力してください"
             Return False
         Catch ex As Exception
@@ -1017,8 +1015,7 @@ Public Class frm_SekisanTool
     ''' </summary>
     Private Function IsSumBuiCheck(SumBui As String, ErrRowCount As Integer, i As Integer) As Boolean
         Try
-            Dim BuiCode As String = SumBui
-            Select Case BuiCode
+            Select Case SumBui
                 Case Yane
                     Return True
                 Case Yuka
@@ -1238,8 +1235,7 @@ Public Class frm_SekisanTool
             Dim strFileNm As String = ""
             Dim ShebetsuDataPathArr() As String
             Dim IsCSVSekisanCnt As Integer
-            Dim DR As DialogResult = Nothing
-            DR = CFile.gco_OpenFileDlg(strFilePath, CDef.gcenm_FileType.CSV, strFileName, False, strFileNm, Nothing, False)
+            Dim DR As DialogResult = CFile.gco_OpenFileDlg(strFilePath, CDef.gcenm_FileType.CSV, strFileName, False, strFileNm, Nothing, False)
             If DR = DialogResult.OK Then
 
                 ' A previous error list is cleared when a new file is chosen, because its row
@@ -1575,8 +1571,7 @@ Public Class frm_SekisanTool
 
 
                 If DialogRtn = DialogResult.Yes Then
-                    Dim p As New System.Diagnostics.Process
-                    p = System.Diagnostics.Process.Start(strPath)
+                    System.Diagnostics.Process.Start(strPath)
                 End If
             End If
 

@@ -139,8 +139,7 @@ Partial Public Class frm_SummarySheet
                                         .Cells(subRow, x + 9).Value = resultAdd.ToString("F")
                                     Else
                                         resultAdd = Int(resultAdd * iHanni + 0.5) / iHanni
-                                        Dim dResult As Double = Math.Round(resultAdd, 3)
-                                        SesangoukeiAdd = dResult.ToString
+                                        SesangoukeiAdd = Math.Round(resultAdd, 3).ToString
                                         If SesangoukeiAdd = "0" Then
                                             SesangoukeiAdd = ""
                                         End If

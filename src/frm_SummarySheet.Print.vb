@@ -159,10 +159,9 @@ Partial Public Class frm_SummarySheet
             MessageBoxButtons.YesNo) '2008/03/05 統合Ver改修
             If Ret2 = DialogResult.Yes Then
                 'Excelを実行
-                Dim p As New System.Diagnostics.Process()
                 ' Start opens the file through its shell file association rather than by launching
                 ' Excel directly.
-                p = System.Diagnostics.Process.Start(tFileName)
+                System.Diagnostics.Process.Start(tFileName)
             End If
 
 
