@@ -489,10 +489,9 @@ Public Class CLineColor
         Dim Color As Integer
     End Structure
     ''' <summary>
-    ''' Upper bound 39 gives 40 elements, indices 0 to gcint_ColorMax. Both must change together,
-    ''' along with the last Case.
+    ''' Indices 0 to gcint_ColorMax. The last Case must change with gcint_ColorMax.
     ''' </summary>
-    Private Shared mcobj_Colors(39) As mcobj_Color
+    Private Shared mcobj_Colors(gcint_ColorMax) As mcobj_Color
 
 #Region "セット及びゲッティング色コード"
     '----------------------------------------------------------------------------------------

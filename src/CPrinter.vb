@@ -171,7 +171,7 @@ Public Class CPrinter
             Case PRINTER_STATUS_IO_ACTIVE
                 cstr_prnmsg = "IOアクティブ"
 
-            Case 32
+            Case PRINTER_STATUS_MANUAL_FEED
                 cstr_prnmsg = "手差し中"
 
             Case PRINTER_STATUS_NO_TONER
@@ -216,7 +216,7 @@ Public Class CPrinter
             Case PRINTER_STATUS_TONER_LOW
                 cstr_prnmsg = "トナー少"
 
-            Case 1048576
+            Case PRINTER_STATUS_USER_INTERVENTION
                 cstr_prnmsg = "応答無し"
 
             Case PRINTER_STATUS_WAITING
