@@ -6,7 +6,6 @@ Imports System.Data.SqlClient
 Imports ExcelCreator
 
 Partial Public Class frm_SummarySheet
-    Inherits System.Windows.Forms.Form
 
 #Region " イベント処理 "
 

@@ -1,5 +1,4 @@
 Partial Class frm_SummarySheet
-    Inherits System.Windows.Forms.Form
 
     Friend WithEvents rmn_Tree As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents rmnu_Tree_Copy As System.Windows.Forms.ToolStripMenuItem

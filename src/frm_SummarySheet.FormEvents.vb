@@ -4,7 +4,6 @@ Imports FarPoint.Win.Spread.Model
 Imports System.Text
 
 Partial Public Class frm_SummarySheet
-    Inherits System.Windows.Forms.Form
 
     Private WithEvents spd_Middle As FarPoint.Win.Spread.FpSpread
 

@@ -2,7 +2,6 @@ Option Explicit On
 Imports FarPoint.Win.Spread
 
 Partial Public Class frm_SummarySheet
-    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Fills one lower-sheet column per upper-sheet column. Lower-sheet columns 0-7 hold the

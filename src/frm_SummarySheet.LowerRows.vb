@@ -7,7 +7,6 @@ Imports ExcelCreator
 Imports System.Text
 
 Partial Public Class frm_SummarySheet
-    Inherits System.Windows.Forms.Form
 
     '======================================================
     'モジュール：Spreadに部屋の行と小計行を設定する

@@ -9,7 +9,6 @@ Imports FarPoint.Win.Spread.CellType
 Imports ExcelCreator
 
 Partial Public Class frm_SummarySheet
-    Inherits System.Windows.Forms.Form
 
 #Region "コンボボックスへのデータセット"
 

@@ -1,7 +1,6 @@
 Imports ExcelCreator
 
 Partial Public Class frm_SummarySheet
-    Inherits System.Windows.Forms.Form
 
     '********************************************************************************
     'Form   :frm_SummarySheet

@@ -4,7 +4,6 @@ Imports System.Drawing.Printing
 Imports ExcelCreator
 
 Partial Public Class frm_SummarySheet
-    Inherits System.Windows.Forms.Form
 
     '強制固定化
     Private Sub DesignSetAll(ByVal MaxRow As Integer, ByVal DelRowS As Integer, ByVal CellCol As Integer)

@@ -1,6 +1,5 @@
 Imports ExcelCreator
 Partial Public Class frm_SummarySheet
-    Inherits System.Windows.Forms.Form
 
 #Region "内外に区分部分"
     ''' <summary>

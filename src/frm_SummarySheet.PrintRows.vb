@@ -8,7 +8,6 @@ Imports ExcelCreator
 
 
 Partial Public Class frm_SummarySheet
-	Inherits System.Windows.Forms.Form
 	
 	'------------------------------------------------------------------------------------
 	'7/8 変更

@@ -5,7 +5,6 @@ Imports FarPoint.Win.Spread.CellType
 Imports FarPoint.Win
 
 Partial Public Class frm_SummarySheet
-	Inherits System.Windows.Forms.Form
 
 
 #Region "Private Sub OutPutSyoukeiSelect"

@@ -1,5 +1,4 @@
 Partial Public Class frm_SummarySheet
-    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Handles a click on the project tree: the node's depth picks how many key columns (0 to 5) of

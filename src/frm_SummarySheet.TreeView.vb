@@ -12,7 +12,6 @@ Imports System
 Imports System.Runtime.InteropServices
 
 Partial Public Class frm_SummarySheet
-    Inherits System.Windows.Forms.Form
 
     '関数
     Public Function fco_SetTreeView(ByVal pint_Mode As Integer) As Boolean

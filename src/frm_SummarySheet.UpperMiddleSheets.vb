@@ -1,7 +1,6 @@
 Imports System.Text
 
 Partial Public Class frm_SummarySheet
-    Inherits System.Windows.Forms.Form
 
 #Region "UpperBui積算数量集計表の数量セット"
 
