@@ -29,7 +29,7 @@ Partial Class frm_ChangeData
         Me.GroupBox1 = New System.Windows.Forms.GroupBox()
         Me.rbnKBCS = New System.Windows.Forms.RadioButton()
         Me.rbnBCS = New System.Windows.Forms.RadioButton()
-        Me.rbnCT_NET = New System.Windows.Forms.RadioButton()
+        Me.rbnCI_NET = New System.Windows.Forms.RadioButton()
         Me.btnOK = New System.Windows.Forms.Button()
         Me.btnCancel = New System.Windows.Forms.Button()
         Me.Label2 = New System.Windows.Forms.Label()
@@ -67,7 +67,7 @@ Partial Class frm_ChangeData
         '
         Me.GroupBox1.Controls.Add(Me.rbnKBCS)
         Me.GroupBox1.Controls.Add(Me.rbnBCS)
-        Me.GroupBox1.Controls.Add(Me.rbnCT_NET)
+        Me.GroupBox1.Controls.Add(Me.rbnCI_NET)
         Me.GroupBox1.Location = New System.Drawing.Point(35, 12)
         Me.GroupBox1.Name = "GroupBox1"
         Me.GroupBox1.Size = New System.Drawing.Size(231, 100)
@@ -95,15 +95,15 @@ Partial Class frm_ChangeData
         Me.rbnBCS.Text = "BCS.CSV ファイル"
         Me.rbnBCS.UseVisualStyleBackColor = True
         '
-        'rbnCT_NET
+        'rbnCI_NET
         '
-        Me.rbnCT_NET.AutoSize = True
-        Me.rbnCT_NET.Location = New System.Drawing.Point(29, 28)
-        Me.rbnCT_NET.Name = "rbnCT_NET"
-        Me.rbnCT_NET.Size = New System.Drawing.Size(178, 16)
-        Me.rbnCT_NET.TabIndex = 0
-        Me.rbnCT_NET.Text = "CI-NET LiteS 互換中間ファイル"
-        Me.rbnCT_NET.UseVisualStyleBackColor = True
+        Me.rbnCI_NET.AutoSize = True
+        Me.rbnCI_NET.Location = New System.Drawing.Point(29, 28)
+        Me.rbnCI_NET.Name = "rbnCI_NET"
+        Me.rbnCI_NET.Size = New System.Drawing.Size(178, 16)
+        Me.rbnCI_NET.TabIndex = 0
+        Me.rbnCI_NET.Text = "CI-NET LiteS 互換中間ファイル"
+        Me.rbnCI_NET.UseVisualStyleBackColor = True
         '
         'btnOK
         '
@@ -172,7 +172,7 @@ Partial Class frm_ChangeData
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
     Friend WithEvents rbnKBCS As System.Windows.Forms.RadioButton
     Friend WithEvents rbnBCS As System.Windows.Forms.RadioButton
-    Friend WithEvents rbnCT_NET As System.Windows.Forms.RadioButton
+    Friend WithEvents rbnCI_NET As System.Windows.Forms.RadioButton
     Friend WithEvents btnOK As System.Windows.Forms.Button
     Friend WithEvents btnCancel As System.Windows.Forms.Button
     Friend WithEvents Label2 As System.Windows.Forms.Label

@@ -50,7 +50,7 @@ Public Class frm_ChangeData
                 Exit Sub
             End If
 
-            If Me.rbnCT_NET.Checked Then
+            If Me.rbnCI_NET.Checked Then
 
                 ' The folder value is joined without a separator, so it has to end with one for
                 ' the file to land inside the folder.
@@ -95,7 +95,7 @@ Public Class frm_ChangeData
             Dim dge_Result As Windows.Forms.DialogResult
 
             ' CI-NET output is a text file; both other formats use the CSV file type.
-            If Me.rbnCT_NET.Checked Then
+            If Me.rbnCI_NET.Checked Then
 
                 enmFileType = CDef.gcenm_FileType.TEXT
 
@@ -165,13 +165,13 @@ Public Class frm_ChangeData
         End Try
     End Sub
 
-    Private Sub rbnCT_NET_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbnCT_NET.CheckedChanged
+    Private Sub rbnCI_NET_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbnCI_NET.CheckedChanged
         Try
-            If Me.rbnCT_NET.Checked Then
+            If Me.rbnCI_NET.Checked Then
                 If Me.txtWorkName.Text = "" Or Me.txtWorkName.Text = "工事名称を入力してください" Then
                     MessageBox.Show("工事名称を入力してください", "警告", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     ' Same once-only warning as in rbnBCS_CheckedChanged.
-                    Me.rbnCT_NET.Checked = False
+                    Me.rbnCI_NET.Checked = False
                     Exit Sub
                 End If
 
@@ -253,12 +253,12 @@ Public Class frm_ChangeData
             ' Select Case True runs the first checked button. The three buttons share GroupBox1,
             ' so at most one can be checked.
             Select Case True
-                Case Me.rbnCT_NET.Checked
+                Case Me.rbnCI_NET.Checked
                     If OutPutBCSCI_Net(strfilecname) Then
-                        MessageBox.Show(rbnCT_NET.Text & "のデータ変換が終了しました。", "情報", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        MessageBox.Show(rbnCI_NET.Text & "のデータ変換が終了しました。", "情報", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Exit Sub
                     Else
-                        MessageBox.Show(rbnCT_NET.Text & "のデータ変換が異常終了しました。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        MessageBox.Show(rbnCI_NET.Text & "のデータ変換が異常終了しました。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Exit Sub
                     End If
                 Case Me.rbnBCS.Checked
@@ -899,7 +899,7 @@ Public Class frm_ChangeData
                 MessageBox.Show("出力先を入力してください", "警告", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Return False
             End If
-            If Me.rbnCT_NET.Checked OrElse Me.rbnKBCS.Checked Then
+            If Me.rbnCI_NET.Checked OrElse Me.rbnKBCS.Checked Then
                 ' The last part after splitting on the platform's directory separator is the file
                 ' name. For names shorter than 4 characters, Substring throws, and the Catch shows
                 ' the exception text and returns False.
@@ -910,7 +910,7 @@ Public Class frm_ChangeData
                     Return False
                 End If
             End If
-            If Me.rbnCT_NET.Checked Then
+            If Me.rbnCI_NET.Checked Then
                 ' Only ".txt" and ".TXT" pass, so ".Txt" is rejected. A path shorter than 4
                 ' characters throws and returns False through the Catch.
                 If Me.txtOutPut.Text.Substring(Me.txtOutPut.Text.Length - 4, 4) = ".txt" _
@@ -931,8 +931,8 @@ Public Class frm_ChangeData
             End If
 
             Select Case True
-                Case Me.rbnCT_NET.Checked
-                    If MessageBox.Show(rbnCT_NET.Text & "へデータ変換を行います。よろしいですか？", "質問", MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Cancel Then
+                Case Me.rbnCI_NET.Checked
+                    If MessageBox.Show(rbnCI_NET.Text & "へデータ変換を行います。よろしいですか？", "質問", MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Cancel Then
                         Return False
                     End If
                 Case Me.rbnBCS.Checked

@@ -71,7 +71,7 @@ Public Class ConversionTests
         Using main = Checked()
             Convert(main, Sub(d)
                               seen.AddRange({d.Modal, d.Text, d.txtWorkName.Text, d.txtOutPut.Text,
-                                             d.rbnCT_NET.Checked OrElse d.rbnBCS.Checked OrElse d.rbnKBCS.Checked})
+                                             d.rbnCI_NET.Checked OrElse d.rbnBCS.Checked OrElse d.rbnKBCS.Checked})
                               d.btnCancel.PerformClick()
                           End Sub)
         End Using
@@ -86,7 +86,7 @@ Public Class ConversionTests
             ' The first save dialog is saved with the name it shows, the second with another.
             Convert(main, Sub(d)
                               d.txtWorkName.Text = "工事"
-                              For Each button In {d.rbnCT_NET, d.rbnBCS, d.rbnKBCS}
+                              For Each button In {d.rbnCI_NET, d.rbnBCS, d.rbnKBCS}
                                   button.Checked = True
                                   paths.Add(d.txtOutPut.Text)
                               Next
@@ -104,7 +104,7 @@ Public Class ConversionTests
     <Fact>
     Public Sub CiNetWritesTabSeparatedCimAndCihInShiftJis()
         Assert.Equal({"CI-NET LiteS 互換中間ファイルへデータ変換を行います。よろしいですか？",
-                      "CI-NET LiteS 互換中間ファイルのデータ変換が終了しました。"}, Write(Function(d) d.rbnCT_NET))
+                      "CI-NET LiteS 互換中間ファイルのデータ変換が終了しました。"}, Write(Function(d) d.rbnCI_NET))
         Dim folder = frm_SekisanTool.CarentFolName
         Assert.Equal({"0001|00|||建築工事|1", "00010001|00|||内装|1",
                       "000100010001|80|(外部)|||", "000100010002|00|タイル|300角||20", "000100010003|90|外部計|||",
@@ -152,7 +152,7 @@ Public Class ConversionTests
         Assert.Equal("BCS.CSV 互換中間ファイルのデータ変換が終了しました。", Write(Function(d) d.rbnKBCS, csv).Last())
         Assert.Equal({"T|外装計", "P|雑", "D|養生", "T|雑計", "T|建築工事計", "T|工事計"},
                      Fields(frm_SekisanTool.CarentFolName & "cim_工事.csv", ","c, 9, 10).Skip(14))
-        Assert.Equal("CI-NET LiteS 互換中間ファイルのデータ変換が終了しました。", Write(Function(d) d.rbnCT_NET, csv).Last())
+        Assert.Equal("CI-NET LiteS 互換中間ファイルのデータ変換が終了しました。", Write(Function(d) d.rbnCI_NET, csv).Last())
         Assert.Equal({"00010003|00|||雑|1", "000100030001|00|養生|||4"},
                      Fields(frm_SekisanTool.CarentFolName & "cim_工事.txt", ControlChars.Tab, 0, 4, 5, 6, 7, 9).Skip(12))
     End Sub
@@ -184,7 +184,7 @@ Public Class ConversionTests
                                      d.rbnBCS.Checked = True
                                      d.txtWorkName.Text = "工事"
                                      d.btnSansyo.PerformClick()
-                                     d.rbnCT_NET.Checked = True
+                                     d.rbnCI_NET.Checked = True
                                      d.txtOutPut.Text = frm_SekisanTool.CarentFolName & "工事.txt"
                                      d.btnOK.PerformClick()
                                      d.txtOutPut.Text = frm_SekisanTool.CarentFolName & "cim_工事.csv"
