@@ -277,12 +277,12 @@ Partial Public Class frm_SummarySheet
         Dim tWriteRow As Integer = 0 '行数
         Dim tGetUnit_Count As Integer = 0 '単位数
         Dim tRoomName As String = "" '室名称
-        Dim tColKensuM As Integer = 30 '建築項目列位置
-        Dim tColKensuT As Integer = 30 '建築項目列位置
-        Dim tColTiryo As Integer = 30 '建築項目列位置
-        Dim tColRoou As Integer = 30 '建築項目列位置
-        Dim tColTihol As Integer = 30 '建築項目列位置
-        Dim tColSinch As Integer = 30 '建築項目列位置
+        Dim StartTotalKouku As Integer = 30 '小計開始行
+        Dim StartTotalZone As Integer = 30 '小計開始行
+        Dim StartTotalStep As Integer = 30 '小計開始行
+        Dim StartTotalTou As Integer = 30 '小計開始行
+        Dim StartTotalNaigai As Integer = 30 '小計開始行
+        Dim StartTotalType As Integer = 30 '小計開始行
 
         ' OutPutBui is given tRooCol and tColMax, which DesignSet reads after the loop.
         Try
@@ -336,7 +336,7 @@ Partial Public Class frm_SummarySheet
                         tGetUnit_Count = OutRoomInfo(tWriteRow, tSyoukei, tRowCnt)
 
                         'ExcelCreator出力
-                        OutPutSyoukeiSelect(tFromRow, tWriteRow, tSyoukei, tColKensuM, tColKensuT, tColRoou, tColTihol, tColSinch, tColTiryo, tGetUnit_Count, tRowCnt)
+                        OutPutSyoukeiSelect(tFromRow, tWriteRow, tSyoukei, StartTotalKouku, StartTotalZone, StartTotalTou, StartTotalNaigai, StartTotalType, StartTotalStep, tGetUnit_Count, tRowCnt)
 
                         '書込み行を移行
                         tWriteRow += 1
@@ -352,7 +352,7 @@ Partial Public Class frm_SummarySheet
 
                         'データ開始位置にセット
                         tGetUnit_Count = OutRoomInfo(tWriteRow, tSyoukei, tRowCnt)
-                        OutPutSyoukeiSelect(tFromRow, tWriteRow, tSyoukei, tColKensuM, tColKensuT, tColRoou, tColTihol, tColSinch, tColTiryo, tGetUnit_Count, tRowCnt)
+                        OutPutSyoukeiSelect(tFromRow, tWriteRow, tSyoukei, StartTotalKouku, StartTotalZone, StartTotalTou, StartTotalNaigai, StartTotalType, StartTotalStep, tGetUnit_Count, tRowCnt)
 
                         '書込み行を移行
                         tWriteRow += 1
@@ -401,12 +401,12 @@ Partial Public Class frm_SummarySheet
         Dim tRooCol As Integer = 0 '室名称位置
         Dim tWriteRow As Integer = 0 '行数
         Dim tGetUnit_Count As Integer = 0 '単位数
-        Dim tColKensuM As Integer = 30 '建築項目列位置
-        Dim tColKensuT As Integer = 30 '建築項目列位置
-        Dim tColTiryo As Integer = 30 '建築項目列位置
-        Dim tColRoou As Integer = 30 '建築項目列位置
-        Dim tColTihol As Integer = 30 '建築項目列位置
-        Dim tColSinch As Integer = 30 '建築項目列位置
+        Dim StartTotalKouku As Integer = 30 '小計開始行
+        Dim StartTotalZone As Integer = 30 '小計開始行
+        Dim StartTotalStep As Integer = 30 '小計開始行
+        Dim StartTotalTou As Integer = 30 '小計開始行
+        Dim StartTotalNaigai As Integer = 30 '小計開始行
+        Dim StartTotalType As Integer = 30 '小計開始行
 
         Try
 
@@ -473,7 +473,7 @@ Partial Public Class frm_SummarySheet
                         'データ開始位置にセット
                         tGetUnit_Count = OutRoomInfo(tWriteRow, tSyoukei, tRowCnt)
                         'データコピー
-                        OutPutSyoukeiSelect(tFromRow, tWriteRow, tSyoukei, tColKensuM, tColKensuT, tColRoou, tColTihol, tColSinch, tColTiryo, tGetUnit_Count, tRowCnt)
+                        OutPutSyoukeiSelect(tFromRow, tWriteRow, tSyoukei, StartTotalKouku, StartTotalZone, StartTotalTou, StartTotalNaigai, StartTotalType, StartTotalStep, tGetUnit_Count, tRowCnt)
 
                         '書込み行を移行
                         tWriteRow += 1
@@ -482,7 +482,7 @@ Partial Public Class frm_SummarySheet
                         ' Grand-total rows are written whichever node is selected.
                         tGetUnit_Count = OutRoomInfo(tWriteRow, tSyoukei, tRowCnt)
                         'データコピー
-                        OutPutSyoukeiSelect(tFromRow, tWriteRow, tSyoukei, tColKensuM, tColKensuT, tColRoou, tColTihol, tColSinch, tColTiryo, tGetUnit_Count, tRowCnt)
+                        OutPutSyoukeiSelect(tFromRow, tWriteRow, tSyoukei, StartTotalKouku, StartTotalZone, StartTotalTou, StartTotalNaigai, StartTotalType, StartTotalStep, tGetUnit_Count, tRowCnt)
 
                         '書込み行を移行
                         tWriteRow += 1
@@ -535,12 +535,12 @@ Partial Public Class frm_SummarySheet
         Dim tRooCol As Integer = 0 '室名称位置
         Dim tWriteRow As Integer = 0 '行数
         Dim tGetUnit_Count As Integer = 0 '単位数
-        Dim tColKensuM As Integer = 30 '建築項目列位置
-        Dim tColKensuT As Integer = 30 '建築項目列位置
-        Dim tColTiryo As Integer = 30 '建築項目列位置
-        Dim tColRoou As Integer = 30 '建築項目列位置
-        Dim tColTihol As Integer = 30 '建築項目列位置
-        Dim tColSinch As Integer = 30 '建築項目列位置
+        Dim StartTotalKouku As Integer = 30 '小計開始行
+        Dim StartTotalZone As Integer = 30 '小計開始行
+        Dim StartTotalStep As Integer = 30 '小計開始行
+        Dim StartTotalTou As Integer = 30 '小計開始行
+        Dim StartTotalNaigai As Integer = 30 '小計開始行
+        Dim StartTotalType As Integer = 30 '小計開始行
 
         Try
 
@@ -606,7 +606,7 @@ Partial Public Class frm_SummarySheet
                         'データ開始位置にセット
                         tGetUnit_Count = OutRoomInfo(tWriteRow, tSyoukei, tRowCnt)
                         'データコピー
-                        OutPutSyoukeiSelect(tFromRow, tWriteRow, tSyoukei, tColKensuM, tColKensuT, tColRoou, tColTihol, tColSinch, tColTiryo, tGetUnit_Count, tRowCnt)
+                        OutPutSyoukeiSelect(tFromRow, tWriteRow, tSyoukei, StartTotalKouku, StartTotalZone, StartTotalTou, StartTotalNaigai, StartTotalType, StartTotalStep, tGetUnit_Count, tRowCnt)
 
                         '書込み行を移行
                         tWriteRow += 1
@@ -615,7 +615,7 @@ Partial Public Class frm_SummarySheet
 
                         tGetUnit_Count = OutRoomInfo(tWriteRow, tSyoukei, tRowCnt)
                         'データコピー
-                        OutPutSyoukeiSelect(tFromRow, tWriteRow, tSyoukei, tColKensuM, tColKensuT, tColRoou, tColTihol, tColSinch, tColTiryo, tGetUnit_Count, tRowCnt)
+                        OutPutSyoukeiSelect(tFromRow, tWriteRow, tSyoukei, StartTotalKouku, StartTotalZone, StartTotalTou, StartTotalNaigai, StartTotalType, StartTotalStep, tGetUnit_Count, tRowCnt)
 
                         '書込み行を移行
                         tWriteRow += 1

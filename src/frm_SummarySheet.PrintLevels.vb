@@ -30,13 +30,13 @@ Partial Public Class frm_SummarySheet
         Dim SheetNum As Integer = 0
         Dim RoomInfoLine As Integer = 0
 
-        '自動幅設定格納用
-        Dim NameW As Integer = 30
-        Dim CategoryW As Integer = 30
-        Dim SyuzaiW As Integer = 30
-        Dim syuzaiHousikiW As Integer = 30
-        Dim syukuNumW As Integer = 30
-        Dim syuzaiUnitW As Integer = 30
+        '小計開始行
+        Dim StartTotalKouku As Integer = 30
+        Dim StartTotalZone As Integer = 30
+        Dim StartTotalTou As Integer = 30
+        Dim StartTotalNaigai As Integer = 30
+        Dim StartTotalType As Integer = 30
+        Dim StartTotalStep As Integer = 30
 
         Dim RoomBui As Integer
 
@@ -118,7 +118,7 @@ Partial Public Class frm_SummarySheet
                         'データ書き込み
                         RoomInfoLine = OutRoomInfo(spdLowerData, parts_Row, spdLowerMode)
                         '小計の設定
-                        OutPutSyoukeiSelect(Parts_Top_Col, spdLowerData, parts_Row, NameW, CategoryW, SyuzaiW, syuzaiHousikiW, syukuNumW, syuzaiUnitW, RoomInfoLine, spdLowerMode)
+                        OutPutSyoukeiSelect(Parts_Top_Col, spdLowerData, parts_Row, StartTotalKouku, StartTotalZone, StartTotalTou, StartTotalNaigai, StartTotalType, StartTotalStep, RoomInfoLine, spdLowerMode)
 
                         ' The subtotal row is written and styled at the same output row before the
                         ' counter moves on.
@@ -129,7 +129,7 @@ Partial Public Class frm_SummarySheet
                         'データ書き込み
                         RoomInfoLine = OutRoomInfo(spdLowerData, parts_Row, spdLowerMode)
                         '小計の設定
-                        OutPutSyoukeiSelect(Parts_Top_Col, spdLowerData, parts_Row, NameW, CategoryW, SyuzaiW, syuzaiHousikiW, syukuNumW, syuzaiUnitW, RoomInfoLine, spdLowerMode)
+                        OutPutSyoukeiSelect(Parts_Top_Col, spdLowerData, parts_Row, StartTotalKouku, StartTotalZone, StartTotalTou, StartTotalNaigai, StartTotalType, StartTotalStep, RoomInfoLine, spdLowerMode)
 
                         ' Totals are written even when no row matched the node, so a report can
                         ' hold totals without details.
@@ -192,13 +192,13 @@ Partial Public Class frm_SummarySheet
         Dim SheetNum As Integer = 0
         Dim RoomInfoLine As Integer = 0
 
-        '自動幅設定格納用
-        Dim NameW As Integer = 30
-        Dim CategoryW As Integer = 30
-        Dim SyuzaiW As Integer = 30
-        Dim syuzaiHousikiW As Integer = 30
-        Dim syukuNumW As Integer = 30
-        Dim syuzaiUnitW As Integer = 30
+        '小計開始行
+        Dim StartTotalKouku As Integer = 30
+        Dim StartTotalZone As Integer = 30
+        Dim StartTotalTou As Integer = 30
+        Dim StartTotalNaigai As Integer = 30
+        Dim StartTotalType As Integer = 30
+        Dim StartTotalStep As Integer = 30
 
         Dim RoomBui As Integer
 
@@ -267,7 +267,7 @@ Partial Public Class frm_SummarySheet
                         'データ書き込み
                         RoomInfoLine = OutRoomInfo(spdLowerData, parts_Row, spdLowerMode)
                         '小計の設定
-                        OutPutSyoukeiSelect(Parts_Top_Col, spdLowerData, parts_Row, NameW, CategoryW, SyuzaiW, syuzaiHousikiW, syukuNumW, syuzaiUnitW, RoomInfoLine, spdLowerMode)
+                        OutPutSyoukeiSelect(Parts_Top_Col, spdLowerData, parts_Row, StartTotalKouku, StartTotalZone, StartTotalTou, StartTotalNaigai, StartTotalType, StartTotalStep, RoomInfoLine, spdLowerMode)
 
                         spdLowerData = spdLowerData + 1
 
@@ -276,7 +276,7 @@ Partial Public Class frm_SummarySheet
                         'データ書き込み
                         RoomInfoLine = OutRoomInfo(spdLowerData, parts_Row, spdLowerMode)
                         '小計の設定
-                        OutPutSyoukeiSelect(Parts_Top_Col, spdLowerData, parts_Row, NameW, CategoryW, SyuzaiW, syuzaiHousikiW, syukuNumW, syuzaiUnitW, RoomInfoLine, spdLowerMode)
+                        OutPutSyoukeiSelect(Parts_Top_Col, spdLowerData, parts_Row, StartTotalKouku, StartTotalZone, StartTotalTou, StartTotalNaigai, StartTotalType, StartTotalStep, RoomInfoLine, spdLowerMode)
 
                         spdLowerData = spdLowerData + 1
                         '最終行を見つけた場合
@@ -331,13 +331,13 @@ Partial Public Class frm_SummarySheet
         Dim SheetNum As Integer = 0
         Dim RoomInfoLine As Integer = 0
 
-        '自動幅設定格納用
-        Dim NameW As Integer = 30
-        Dim CategoryW As Integer = 30
-        Dim SyuzaiW As Integer = 30
-        Dim syuzaiHousikiW As Integer = 30
-        Dim syukuNumW As Integer = 30
-        Dim syuzaiUnitW As Integer = 30
+        '小計開始行
+        Dim StartTotalKouku As Integer = 30
+        Dim StartTotalZone As Integer = 30
+        Dim StartTotalTou As Integer = 30
+        Dim StartTotalNaigai As Integer = 30
+        Dim StartTotalType As Integer = 30
+        Dim StartTotalStep As Integer = 30
 
         Dim RoomBui As Integer
 
@@ -410,7 +410,7 @@ Partial Public Class frm_SummarySheet
                         'データ書き込み
                         RoomInfoLine = OutRoomInfo(spdLowerData, parts_Row, spdLowerMode)
                         '小計の設定
-                        OutPutSyoukeiSelect(Parts_Top_Col, spdLowerData, parts_Row, NameW, CategoryW, SyuzaiW, syuzaiHousikiW, syukuNumW, syuzaiUnitW, RoomInfoLine, spdLowerMode)
+                        OutPutSyoukeiSelect(Parts_Top_Col, spdLowerData, parts_Row, StartTotalKouku, StartTotalZone, StartTotalTou, StartTotalNaigai, StartTotalType, StartTotalStep, RoomInfoLine, spdLowerMode)
 
                         spdLowerData = spdLowerData + 1
 
@@ -419,7 +419,7 @@ Partial Public Class frm_SummarySheet
                         'データ書き込み
                         RoomInfoLine = OutRoomInfo(spdLowerData, parts_Row, spdLowerMode)
                         '小計の設定
-                        OutPutSyoukeiSelect(Parts_Top_Col, spdLowerData, parts_Row, NameW, CategoryW, SyuzaiW, syuzaiHousikiW, syukuNumW, syuzaiUnitW, RoomInfoLine, spdLowerMode)
+                        OutPutSyoukeiSelect(Parts_Top_Col, spdLowerData, parts_Row, StartTotalKouku, StartTotalZone, StartTotalTou, StartTotalNaigai, StartTotalType, StartTotalStep, RoomInfoLine, spdLowerMode)
 
                         spdLowerData = spdLowerData + 1
                         '最終行を見つけた場合

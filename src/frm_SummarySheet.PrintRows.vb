@@ -20,13 +20,13 @@ Partial Public Class frm_SummarySheet
         '------------------------'------------------------'------------------------'------------------------
         Dim LowRowCount As Integer
         Dim i As Integer
-        Dim UnitPrice As Integer    'ベース単価 単価
-        Dim SaveBaseNum As Integer  'ベース単価 歩掛
-        Dim SaveBaseCell As Integer 'ベース単価 材工計
-        Dim SaveBasePrice As Integer
-        Dim SaveSumNum As Integer
-        Dim SaveSumCell As Integer
-        Dim SaveSumPrice As Integer
+        Dim iHanni As Integer    '入力範囲調査(小数点以下桁数)
+        Dim StartTotalKouku As Integer  '小計開始行
+        Dim StartTotalZone As Integer
+        Dim StartTotalTou As Integer
+        Dim StartTotalNaigai As Integer
+        Dim StartTotalType As Integer
+        Dim StartTotalStep As Integer
         Dim ArrCol As String        '列アルファベットbase
         Dim colpage As Integer
         Dim ListRow As Integer      '列記号Row
@@ -34,7 +34,7 @@ Partial Public Class frm_SummarySheet
             'デフォルト設定
             colpage = 0
             LowRowCount = 0
-            UnitPrice = 100
+            iHanni = 100
 
             ArrCol = ""
 
@@ -46,12 +46,12 @@ Partial Public Class frm_SummarySheet
 
                     ' These six counters are reset to 30 at the start of every lower column before
                     ' OutPutSyoukei receives them.
-                    SaveBaseNum = 30
-                    SaveBaseCell = 30
-                    SaveBasePrice = 30
-                    SaveSumNum = 30
-                    SaveSumCell = 30
-                    SaveSumPrice = 30
+                    StartTotalKouku = 30
+                    StartTotalZone = 30
+                    StartTotalTou = 30
+                    StartTotalNaigai = 30
+                    StartTotalType = 30
+                    StartTotalStep = 30
                     ' Once the output column passes SheetMaxCol, output moves to the next sheet
                     ' and restarts at column 8. The heading columns 0–7 are copied onto that sheet
                     ' first, from row 29 down, so each sheet can be read on its own.
@@ -70,7 +70,7 @@ Partial Public Class frm_SummarySheet
                                     ' Rounds half up to two decimals: 3.456 * 100 + 0.5 = 346.1,
                                     ' Int gives 346, and the result is 3.46. 3.451 gives 345.6,
                                     ' then 345, then 3.45.
-                                    .Pos(RoomMaxCol, MaxRow).Value = Int(Double.Parse(CStr(spd_Lower_Sheet1.Cells(RoomMaxRow, RoomMaxCol).Value)) * UnitPrice + 0.5) / UnitPrice
+                                    .Pos(RoomMaxCol, MaxRow).Value = Int(Double.Parse(CStr(spd_Lower_Sheet1.Cells(RoomMaxRow, RoomMaxCol).Value)) * iHanni + 0.5) / iHanni
                                     .Pos(RoomMaxCol, MaxRow).Attr.Box(xlBoxType.xlBoxAll, xlLineStyle.xlThin)
                                 Else
                                     .Pos(RoomMaxCol, MaxRow).Str = CText.gco_Ckara(spd_Lower_Sheet1.Cells(RoomMaxRow, RoomMaxCol).Value)
@@ -99,18 +99,18 @@ Partial Public Class frm_SummarySheet
                         While (LRowCount < spd_Lower_Sheet1.Rows.Count)
                             If (i < 9) Then
                                 If (IsNumeric(spd_Lower_Sheet1.Cells(LRowCount, i).Value)) Then
-                                    .Pos(CellCol, MaxRow).Value = Int(Double.Parse(CStr(spd_Lower_Sheet1.Cells(LRowCount, i).Value)) * UnitPrice + 0.5) / UnitPrice
+                                    .Pos(CellCol, MaxRow).Value = Int(Double.Parse(CStr(spd_Lower_Sheet1.Cells(LRowCount, i).Value)) * iHanni + 0.5) / iHanni
                                 Else
                                     .Pos(CellCol, MaxRow).Str = CText.gco_Ckara(spd_Lower_Sheet1.Cells(LRowCount, i).Value)
                                 End If
                                 ListRow = MaxRow
                             ElseIf (IsNumeric(spd_Lower_Sheet1.Cells(LRowCount, i).Value) AndAlso spd_Lower_Sheet1.Cells(LRowCount, 8).Value = "" AndAlso spd_Lower_Sheet1.Cells(LRowCount, 7).Value <> "合計") Then
-                                .Pos(CellCol, MaxRow).Value = Int(Double.Parse(CStr(spd_Lower_Sheet1.Cells(LRowCount, i).Value)) * UnitPrice + 0.5) / UnitPrice
+                                .Pos(CellCol, MaxRow).Value = Int(Double.Parse(CStr(spd_Lower_Sheet1.Cells(LRowCount, i).Value)) * iHanni + 0.5) / iHanni
                             ElseIf (spd_Lower_Sheet1.Cells(LRowCount, 8).Value <> "") Then
                                 ' ListRow holds the last row written from the heading columns (i <
                                 ' 9). It is passed on so the subtotal output knows where the list
                                 ' ends.
-                                OutPutSyoukei(CellCol, MaxRow, LRowCount, SaveBaseNum, SaveBaseCell, SaveBasePrice, SaveSumNum, SaveSumCell, SaveSumPrice, ListRow, i)
+                                OutPutSyoukei(CellCol, MaxRow, LRowCount, StartTotalKouku, StartTotalZone, StartTotalTou, StartTotalNaigai, StartTotalType, StartTotalStep, ListRow, i)
                             ElseIf (spd_Lower_Sheet1.Cells(LRowCount, 7).Value = "合計") Then
                                 '下部の上部の合計欄が「合計」のとき
                                 ArrCol = number2alphabet(CellCol + 1)
@@ -147,7 +147,7 @@ Partial Public Class frm_SummarySheet
         '2005'06/16
         '部屋情報作成　内訳項目部床、内枠境内
         Dim i As Integer
-        Dim UnitPrice As Integer = 100    'ベース単価 単価
+        Dim iHanni As Integer = 100    '入力範囲調査(小数点以下桁数)
 
 
         Dim Ilen As Integer = spd_Lower_Sheet1.Rows.Count
@@ -178,7 +178,7 @@ Partial Public Class frm_SummarySheet
                             i = i + 1
                         End If
                         If IsNumeric(spd_Lower_Sheet1.Cells(LowRowCount, LowColCount + 9).Value) Then
-                            .Pos(CellCol, MaxRow).Value = Int(Double.Parse(CStr(spd_Lower_Sheet1.Cells(LowRowCount, LowColCount + 9).Value)) * UnitPrice + 0.5) / UnitPrice
+                            .Pos(CellCol, MaxRow).Value = Int(Double.Parse(CStr(spd_Lower_Sheet1.Cells(LowRowCount, LowColCount + 9).Value)) * iHanni + 0.5) / iHanni
                             .Pos(CellCol, MaxRow).Attr.LineRight = xlLineStyle.xlThin
                             .Pos(CellCol, MaxRow).Attr.LineBottom = xlLineStyle.xlThin
                         Else
@@ -363,7 +363,7 @@ Partial Public Class frm_SummarySheet
 
         Dim YCount As Integer = 0
 
-        Dim UnitPrice As Integer = 100
+        Dim iHanni As Integer = 100
         Dim sp_pitch As Integer = 0
         Dim colpage As Integer = 0
         Try
@@ -482,7 +482,7 @@ Partial Public Class frm_SummarySheet
                         .Pos(CellCol, 26).Attr.LineTop = xlLineStyle.xlMedium
                         ' Double.Parse throws on a blank or non-numeric total. The Catch then
                         ' shows the message, and the remaining columns are left unwritten.
-                        .Pos(CellCol, 27).Value = Int(Double.Parse(CStr(spd_Middle_Sheet1.Cells(1, RoomMaxCol).Value)) * UnitPrice + 0.5) / UnitPrice  '総合計金額(単)
+                        .Pos(CellCol, 27).Value = Int(Double.Parse(CStr(spd_Middle_Sheet1.Cells(1, RoomMaxCol).Value)) * iHanni + 0.5) / iHanni  '総合計金額(単)
 
                         .Pos(CellCol, 27).Attr.LineBottom = xlLineStyle.xlMedium
                         .Pos(CellCol, 27).Attr.LineRight = xlLineStyle.xlThin
@@ -506,10 +506,10 @@ Partial Public Class frm_SummarySheet
     Private Sub OutPutUnitSum()
         Dim CellCol As Integer = 8
         Dim RoomMaxCol As Integer = 0
-        Dim UnitPrice As Integer
+        Dim iHanni As Integer
         Dim ii As Integer = 0
         Dim SheetMax As Integer = 0
-        UnitPrice = 100
+        iHanni = 100
         Try
             With XlsCreator1
 
@@ -533,7 +533,7 @@ Partial Public Class frm_SummarySheet
                     .Pos(CellCol, 26).Attr.LineTop = xlLineStyle.xlMedium
                     ' Double.Parse throws on a blank or non-numeric total. The Catch then shows
                     ' the message, and the remaining columns are left unwritten.
-                    .Pos(CellCol, 27).Value = Int(Double.Parse(CStr(spd_Middle_Sheet1.Cells(1, RoomMaxCol).Value)) * UnitPrice + 0.5) / UnitPrice
+                    .Pos(CellCol, 27).Value = Int(Double.Parse(CStr(spd_Middle_Sheet1.Cells(1, RoomMaxCol).Value)) * iHanni + 0.5) / iHanni
                     .Pos(CellCol, 27).Attr.LineBottom = xlLineStyle.xlMedium
                     .Pos(CellCol, 27).Attr.LineRight = xlLineStyle.xlThin
                     RoomMaxCol = RoomMaxCol + 1
